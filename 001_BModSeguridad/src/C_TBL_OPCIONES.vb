@@ -56,11 +56,11 @@ Public Class C_TBL_OPCIONES
 
             Catch ex As Exception
                 str_Mensaje = ex.Message
-                Return CreaDataSetError("0", (str_Mensaje))
+                Return FG_Validaciones.CreaDataSetError("0", (str_Mensaje))
             End Try
         Else
             ' The validation messages go out unchanged, with their "<br>" separators.
-            Return CreaDataSetError("0", strRetorno)
+            Return FG_Validaciones.CreaDataSetError("0", strRetorno)
         End If
 
     End Function
@@ -215,10 +215,10 @@ Public Class C_TBL_OPCIONES
 
             Catch ex As Exception
                 str_Mensaje = ex.Message
-                Return CreaDataSetError("0", (str_Mensaje))
+                Return FG_Validaciones.CreaDataSetError("0", (str_Mensaje))
             End Try
         Else
-            Return CreaDataSetError("0", strRetorno)
+            Return FG_Validaciones.CreaDataSetError("0", strRetorno)
         End If
 
     End Function
@@ -254,10 +254,10 @@ Public Class C_TBL_OPCIONES
 
             Catch ex As Exception
                 str_Mensaje = ex.Message
-                Return CreaDataSetError("0", (str_Mensaje))
+                Return FG_Validaciones.CreaDataSetError("0", (str_Mensaje))
             End Try
         Else
-            Return CreaDataSetError("0", strRetorno)
+            Return FG_Validaciones.CreaDataSetError("0", strRetorno)
         End If
 
     End Function

@@ -1,0 +1,22 @@
+' Disabled: the libraries keep str_cadenaSQL and str_mensaje in modules shared by every caller.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+Module M_Comun
+
+   ''' <summary>
+   ''' The SqlClient connection string that iniciar.sh hands on to the tests.
+   ''' </summary>
+   Public ReadOnly Cadena As String = Environment.GetEnvironmentVariable("CADENA_CONEXION_SQL")
+
+   ''' <summary>
+   ''' The code ("1" or "0") of the first row of a DataSet given back by a class.
+   ''' </summary>
+   Public Function Codigo(ByVal Ds_Datos As DataSet) As String
+      Return CStr(Ds_Datos.Tables(0).Rows(0)("ERROR"))
+   End Function
+
+   Public Function Mensaje(ByVal Ds_Datos As DataSet) As String
+      Return CStr(Ds_Datos.Tables(0).Rows(0)("MENSAJE"))
+   End Function
+
+End Module
