@@ -38,4 +38,34 @@ Public Class PruebasCatalogo
       Assert.Equal(Id, CStr(Catalogo.F_GET_TBL_CATALOGO("T", "Sabores", "2", Cadena).Tables(0).Rows.Cast(Of DataRow).Single()("ID_CATALOGO")))
    End Sub
 
+   ' Validation: these calls never reach the database.
+   Private Const SinServidor As String = "Data Source=sin servidor"
+
+   <Fact>
+   Public Sub Buscar_CampoBlancoSeRechazaConCodigoCero()
+      Dim Ds_Datos = Catalogo.F_GET_TBL_CATALOGO("", "T", "T", SinServidor)
+      Assert.Equal("0", Codigo(Ds_Datos))
+      Assert.Equal("El campo: pID_CATALOGO, no acepta valor blanco o espacio. <br>El campo: pID_CATALOGO, solo se aceptan valores númericos. <br>", Mensaje(Ds_Datos))
+   End Sub
+
+   <Fact>
+   Public Sub Registrar_RechazoVuelveComoTextoConCadaMensaje()
+      Assert.Equal("El campo: pC_DESCRIPCION, supera la longitud permitida. Longitud Permitida: 50.<br>El campo: pUSUREG, solo se aceptan valores texto. <br>",
+                   Catalogo.F_SET_INSERT_TBL_CATALOGO(New String("x"c, 51), "123", SinServidor))
+   End Sub
+
+   <Fact>
+   Public Sub Actualizar_IdNegativoDecimalYEstatusCeroSeRechazan_TNoSeValida()
+      Dim Ds_Datos = Catalogo.F_SET_UPDATE_TBL_CATALOGO("-2.5", "T", "T", "0", SinServidor)
+      Assert.Equal("0", Codigo(Ds_Datos))
+      Assert.Equal("El campo: pID_CATALOGO, no se aceptan valores negativos. <br>El campo: pID_CATALOGO, no se aceptan valores decimales. <br>El campo: pSTATUS, no acepta valor CERO (0). <br>", Mensaje(Ds_Datos))
+   End Sub
+
+   <Fact>
+   Public Sub CambiarEstatus_ArgumentoNothingDevuelveSoloElTextoDeLaExcepcion()
+      Dim Ds_Datos = Catalogo.F_SET_UPDATE_STS_TBL_CATALOGO(Nothing, "ADMIN", "2", SinServidor)
+      Assert.Equal("0", Codigo(Ds_Datos))
+      Assert.Equal(New NullReferenceException().Message, Mensaje(Ds_Datos))
+   End Sub
+
 End Class
