@@ -2,6 +2,12 @@ Public Class PruebasVideoIntro
 
    Private ReadOnly Video As New C_TBL_VIDEO_INTRO
 
+   Public Sub New()
+      ' The division the videos carry; registering it again fails on its unique code, ignored.
+      Dim Division As New C_TBL_DIVISIONES
+      Division.F_SET_INSERT_TBL_DIVISIONES("VID", "Videos", "ADMIN", Cadena)
+   End Sub
+
    <Fact>
    Public Sub Registrar_DevuelveElIdDelVideoNuevoConEstatusInicial()
       Dim Id = Video.F_SET_INSERT_TBL_VIDEO_INTRO("VID", "https://videos/uno.mp4", "ADMIN", Cadena)

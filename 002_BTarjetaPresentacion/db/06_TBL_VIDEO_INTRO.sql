@@ -2,7 +2,7 @@
 -- GET matches any value.
 CREATE TABLE tbl_video_intro (
    id_video_intro      integer GENERATED ALWAYS AS IDENTITY PRIMARY KEY,
-   cve_division        varchar(3) NOT NULL,
+   cve_division        varchar(3) NOT NULL REFERENCES tbl_divisiones (cve_division),
    vid_url_video       varchar(300) NOT NULL,
    vid_usuarioregistro varchar(30) NOT NULL,
    vid_status          integer NOT NULL
