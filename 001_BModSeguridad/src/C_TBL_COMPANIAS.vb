@@ -12,7 +12,7 @@ Public Class C_TBL_COMPANIAS
         Dim AdaptadorDatos As New OleDb.OleDbDataAdapter
         Dim DataSetFunciones As New DataSet("MiDataSet")
         Dim Validar As New FuncionesGenerales10.Validaciones
-        If Validar_Datos_RPGET_FAEL037_COMPANIAS(EsquemaSP) = 0 Then
+        If Validar_Datos_RPGET_FAEL037_COMPANIAS(EsquemaSP) <> 1 Then
             Return Validar.CreaDataSetError("0", "TIPO DE DATO INCORRECTO")
         End If
         Try
@@ -66,7 +66,7 @@ Public Class C_TBL_COMPANIAS
         Dim AdaptadorDatos As New OleDb.OleDbDataAdapter
         Dim DataSetFunciones As New DataSet("MiDataSet")
         Dim Validar As New FuncionesGenerales10.Validaciones
-        If Validar_Datos_RPGET_FAEL047_COMPANIAS_NUMERICO(EsquemaSP) = 0 Then
+        If Validar_Datos_RPGET_FAEL047_COMPANIAS_NUMERICO(EsquemaSP) <> 1 Then
             Return Validar.CreaDataSetError("0", "TIPO DE DATO INCORRECTO")
         End If
         Try
@@ -111,7 +111,7 @@ Public Class C_TBL_COMPANIAS
         Dim AdaptadorDatos As New OleDb.OleDbDataAdapter
         Dim DataSetFunciones As New DataSet("MiDataSet")
         Dim Validar As New FuncionesGenerales10.Validaciones
-        If Validar_Datos_RPGET_FAEL050_COMPANIAS_KEY_NUMERICO(EsquemaSP, Numcia) = 0 Then
+        If Validar_Datos_RPGET_FAEL050_COMPANIAS_KEY_NUMERICO(EsquemaSP, Numcia) <> 1 Then
             Return Validar.CreaDataSetError("0", "TIPO DE DATO INCORRECTO")
         End If
         Try
