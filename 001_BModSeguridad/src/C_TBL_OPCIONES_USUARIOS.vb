@@ -16,7 +16,7 @@ Public Class C_TBL_OPCIONES_USUARIOS
                 str_cadenaSQL = "SP_GET_TBL_OPCIONES_USUARIOS " & _
                 "'" & Replace(pID_OPCIONES_USUARIOS, "'", "''") & "', " & _
                 "'" & Replace(pID_NUMUSR, "'", "''") & "', " & _
-                "'" & Replace(pID_OPCION, "'", "''") & "'"
+                "'" & Replace(pID_OPCION, "'", "''") & "', '" & Replace(pOPCU_STATUS, "'", "''") & "'"
 
                 'funcion en M_Funciones que ejecuta un SP y devuelve un Dataset
                 dtsDatos = TraeDataSetSQL(str_cadenaSQL, str_NombreDataBase)
