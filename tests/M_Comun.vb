@@ -9,6 +9,11 @@ Module M_Comun
    Public ReadOnly Cadena As String = Environment.GetEnvironmentVariable("CADENA_CONEXION_SQL")
 
    ''' <summary>
+   ''' A connection string for calls that validation stops before they reach the database.
+   ''' </summary>
+   Public Const SinServidor As String = "Data Source=sin servidor"
+
+   ''' <summary>
    ''' The code ("1" or "0") of the first row of a DataSet given back by a class.
    ''' </summary>
    Public Function Codigo(ByVal Ds_Datos As DataSet) As String

@@ -38,9 +38,6 @@ Public Class PruebasCatalogo
       Assert.Equal(Id, CStr(Catalogo.F_GET_TBL_CATALOGO("T", "Sabores", "2", Cadena).Tables(0).Rows.Cast(Of DataRow).Single()("ID_CATALOGO")))
    End Sub
 
-   ' Validation: these calls never reach the database.
-   Private Const SinServidor As String = "Data Source=sin servidor"
-
    <Fact>
    Public Sub Buscar_CampoBlancoSeRechazaConCodigoCero()
       Dim Ds_Datos = Catalogo.F_GET_TBL_CATALOGO("", "T", "T", SinServidor)

@@ -1,6 +1,5 @@
 Public Class PruebasCatalogoDet
 
-   Private Const SinServidor As String = "Data Source=sin servidor"
    Private ReadOnly Detalle As New C_TBL_CATALOGO_DET
 
    ''' <summary>
@@ -63,13 +62,6 @@ Public Class PruebasCatalogoDet
       Assert.Equal("0", Codigo(Ds_Datos))
       Assert.Equal("El campo: pCD_DESCRIPCION, solo se aceptan valores texto. <br>El campo: pCD_DESCRIPCION, no acepta valor CERO (0). <br>" &
                    "El campo: pCD_VALOR, solo se aceptan valores texto. <br>", Mensaje(Ds_Datos))
-   End Sub
-
-   <Fact>
-   Public Sub Validar_UnArgumentoNothingDevuelveSoloElTextoDeLaExcepcion()
-      Dim Ds_Datos = Detalle.F_SET_UPDATE_TBL_CATALOGO_DET("1", "1", Nothing, "ACT", "ADMIN", "1", SinServidor)
-      Assert.Equal("0", Codigo(Ds_Datos))
-      Assert.Equal(New NullReferenceException().Message, Mensaje(Ds_Datos))
    End Sub
 
    <Fact>

@@ -60,7 +60,7 @@ Public Class PruebasCompanias
    Public Sub Registrar_DatosDelAdministradorAceptanBlancoPeroNoCeroNiMasDe30()
       Assert.Equal("El campo: pCMP_NOMBRE_ADMIN, no acepta valor CERO (0). <br>" &
                    "El campo: pCMP_AMATERNO_ADMIN, supera la longitud permitida. Longitud Permitida: 30.<br>",
-                   Compania.F_SET_INSERT_TBL_COMPANIAS("CMP", "8", "Libreria", "logo.png", "fb.com/l", "x.com/l", "l.mx", "0", New String("a"c, 31), "", "", "ADMIN", "Data Source=sin servidor"))
+                   Compania.F_SET_INSERT_TBL_COMPANIAS("CMP", "8", "Libreria", "logo.png", "fb.com/l", "x.com/l", "l.mx", "0", New String("a"c, 31), "", "", "ADMIN", SinServidor))
    End Sub
 
    <Fact>

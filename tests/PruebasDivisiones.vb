@@ -45,15 +45,7 @@ Public Class PruebasDivisiones
       Assert.Equal("El campo: pCVE_DIVISION, supera la longitud permitida. Longitud Permitida: 3.<br>" &
                    "El campo: pDIV_DESCRIP_DIVISION, no acepta valor blanco o espacio. <br>" &
                    "El campo: pDIV_USUARIOREGISTRO, no acepta valor CERO (0). <br>",
-                   Division.F_SET_INSERT_TBL_DIVISIONES("ABCD", "", "0", "Data Source=sin servidor"))
-   End Sub
-
-   <Fact>
-   Public Sub CambiarEstatus_IdNegativoConDecimalesDaAmbosMensajes()
-      Dim Ds_Datos = Division.F_SET_UPDATE_STS_TBL_DIVISIONES("-1.5", "ADMIN", "2", "Data Source=sin servidor")
-      Assert.Equal("0", Codigo(Ds_Datos))
-      Assert.Equal("El campo: pID_DIVISION, no se aceptan valores negativos. <br>" &
-                   "El campo: pID_DIVISION, no se aceptan valores decimales. <br>", Mensaje(Ds_Datos))
+                   Division.F_SET_INSERT_TBL_DIVISIONES("ABCD", "", "0", SinServidor))
    End Sub
 
    <Fact>

@@ -53,10 +53,10 @@ Public Class PruebasImagenesHome
 
    <Fact>
    Public Sub Buscar_IdBlancoONoNumericoSeRechaza()
-      Dim Ds_Datos = Imagen.F_GET_TBL_IMAGENES_HOME("", "T", "T", "T", "T", "T", "Data Source=sin servidor")
+      Dim Ds_Datos = Imagen.F_GET_TBL_IMAGENES_HOME("", "T", "T", "T", "T", "T", SinServidor)
       Assert.Equal("El campo: pID_IMAGENES_HOME, no acepta valor blanco o espacio. <br>" &
                    "El campo: pID_IMAGENES_HOME, solo se aceptan valores númericos. <br>", Mensaje(Ds_Datos))
-      Ds_Datos = Imagen.F_GET_TBL_IMAGENES_HOME("1a", "T", "T", "T", "T", "T", "Data Source=sin servidor")
+      Ds_Datos = Imagen.F_GET_TBL_IMAGENES_HOME("1a", "T", "T", "T", "T", "T", SinServidor)
       Assert.Equal("0", Codigo(Ds_Datos))
       Assert.Equal("El campo: pID_IMAGENES_HOME, solo se aceptan valores númericos. <br>", Mensaje(Ds_Datos))
    End Sub

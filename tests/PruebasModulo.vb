@@ -1,6 +1,5 @@
 Public Class PruebasModulo
 
-   Private Const SinServidor As String = "Data Source=sin servidor"
    Private ReadOnly Modulo As New C_TBL_MODULO
 
    ''' <summary>

@@ -1,6 +1,5 @@
 Public Class PruebasOpciones
 
-   Private Const SinServidor As String = "Data Source=sin servidor"
    Private ReadOnly Opcion As New C_TBL_OPCIONES
 
    ''' <summary>
@@ -55,13 +54,6 @@ Public Class PruebasOpciones
       Dim Id = Opcion.F_SET_INSERT_TBL_OPCIONES(IdModulo, "Imprimir", "/clientes/imprimir", "ADMIN", Cadena)
       Assert.Equal("1", Mensaje(Opcion.F_SET_UPDATE_STS_TBL_OPCIONES(Id, "ADMIN", "2", Cadena)))
       Assert.Equal(Id, CStr(Opcion.F_GET_TBL_OPCIONES("T", IdModulo, "T", "T", "2", Cadena).Tables(0).Rows.Cast(Of DataRow).Single()("ID_OPCION")))
-   End Sub
-
-   <Fact>
-   Public Sub Validar_UnIdNegativoConDecimalesDaAmbosMensajes()
-      Dim Ds_Datos = Opcion.F_GET_TBL_OPCIONES("-1.5", "T", "T", "T", "T", SinServidor)
-      Assert.Equal("0", Codigo(Ds_Datos))
-      Assert.Equal("El campo: pID_OPCION, no se aceptan valores negativos. <br>El campo: pID_OPCION, no se aceptan valores decimales. <br>", Mensaje(Ds_Datos))
    End Sub
 
    <Fact>

@@ -1,6 +1,5 @@
 Public Class PruebasOpcionesUsuarios
 
-   Private Const SinServidor As String = "Data Source=sin servidor"
    Private ReadOnly Permiso As New C_TBL_OPCIONES_USUARIOS
 
    ''' <summary>

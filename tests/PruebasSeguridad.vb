@@ -1,6 +1,5 @@
 Public Class PruebasSeguridad
 
-   Private Const SinServidor As String = "Data Source=sin servidor"
    Private ReadOnly Seguridad As New C_TBL_SEGURIDAD
 
    <Fact>

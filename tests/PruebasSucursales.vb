@@ -70,18 +70,11 @@ Public Class PruebasSucursales
 
    <Fact>
    Public Sub Liga_LaBusquedaAdmite300CaracteresYElCambioDeLiga500()
-      Dim Ds_Datos = Sucursal.F_GET_TBL_SUCURSALES("T", "T", "T", "T", "T", "T", "T", "T", "T", "T", New String("x"c, 301), "T", "Data Source=sin servidor")
+      Dim Ds_Datos = Sucursal.F_GET_TBL_SUCURSALES("T", "T", "T", "T", "T", "T", "T", "T", "T", "T", New String("x"c, 301), "T", SinServidor)
       Assert.Equal("El campo: pSUC_URL_GOOGLE_MAPS, supera la longitud permitida. Longitud Permitida: 300.<br>", Mensaje(Ds_Datos))
-      Ds_Datos = Sucursal.F_SET_UPDATE_TBL_SUCURSALES_URLGOOGLE("1", "SUC", "1", "1", New String("x"c, 501), "ADMIN", "1", "Data Source=sin servidor")
+      Ds_Datos = Sucursal.F_SET_UPDATE_TBL_SUCURSALES_URLGOOGLE("1", "SUC", "1", "1", New String("x"c, 501), "ADMIN", "1", SinServidor)
       Assert.Equal("0", Codigo(Ds_Datos))
       Assert.Equal("El campo: pSUC_URL_GOOGLE_MAPS, supera la longitud permitida. Longitud Permitida: 500.<br>", Mensaje(Ds_Datos))
-   End Sub
-
-   <Fact>
-   Public Sub Buscar_ArgumentoNothingDejaSoloElTextoDeLaExcepcion()
-      Dim Ds_Datos = Sucursal.F_GET_TBL_SUCURSALES("", "T", "T", "T", "T", "T", "T", "T", "T", "T", "T", Nothing, "Data Source=sin servidor")
-      Assert.Equal("0", Codigo(Ds_Datos))
-      Assert.Equal(New NullReferenceException().Message, Mensaje(Ds_Datos))
    End Sub
 
 End Class

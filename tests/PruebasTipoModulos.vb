@@ -1,6 +1,5 @@
 Public Class PruebasTipoModulos
 
-   Private Const SinServidor As String = "Data Source=sin servidor"
    Private ReadOnly Tipo As New C_TBL_TIPOMODULOS
 
    <Fact>

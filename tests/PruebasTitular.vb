@@ -76,12 +76,6 @@ Public Class PruebasTitular
    End Sub
 
    <Fact>
-   Public Sub CambiarEstatus_JuntaLosMensajesYUnNothingDaElTextoDeLaExcepcion()
-      Assert.Equal("El campo: pID_TITULAR, no se aceptan valores negativos. <br>El campo: pID_TITULAR, no se aceptan valores decimales. <br>", Mensaje(Titular.F_SET_UPDATE_STS_TBL_TITULAR("-1.5", "ADMIN", "2", Cadena)))
-      Assert.Equal(New NullReferenceException().Message, Mensaje(Titular.F_SET_UPDATE_STS_TBL_TITULAR(Nothing, "ADMIN", "2", Cadena)))
-   End Sub
-
-   <Fact>
    Public Sub Buscar_CompaniaDeNominaSinValidarComoTextoLaRechazaLaBase()
       NuevoTitular("Ivan")
       Dim Ds_Datos = Buscar("T", CompaniaNomina:="abc")

@@ -56,12 +56,12 @@ Public Class PruebasVideoIntro
    Public Sub Registrar_ClaveYLigaLargasSeRechazanConAmbosMensajes()
       Assert.Equal("El campo: pCVE_DIVISION, supera la longitud permitida. Longitud Permitida: 3.<br>" &
                    "El campo: pVID_URL_VIDEO, supera la longitud permitida. Longitud Permitida: 300.<br>",
-                   Video.F_SET_INSERT_TBL_VIDEO_INTRO("ABCD", New String("x"c, 301), "ADMIN", "Data Source=sin servidor"))
+                   Video.F_SET_INSERT_TBL_VIDEO_INTRO("ABCD", New String("x"c, 301), "ADMIN", SinServidor))
    End Sub
 
    <Fact>
    Public Sub Buscar_EstatusSinReglaNumericaSoloRechazaNegativoYDecimal()
-      Dim Ds_Datos = Video.F_GET_TBL_VIDEO_INTRO("T", "T", "T", "-1.5", "Data Source=sin servidor")
+      Dim Ds_Datos = Video.F_GET_TBL_VIDEO_INTRO("T", "T", "T", "-1.5", SinServidor)
       Assert.Equal("0", Codigo(Ds_Datos))
       Assert.Equal("El campo: pVID_STATUS, no se aceptan valores negativos. <br>El campo: pVID_STATUS, no se aceptan valores decimales. <br>", Mensaje(Ds_Datos))
    End Sub
