@@ -1,8 +1,10 @@
 #!/usr/bin/env bash
 # Starts PostgreSQL (installing it where missing), creates a fresh database, loads every part's
-# db/*.sql and any .sql file named first on the command line, builds and starts the SQL Server
-# stand-in (stubs/ServidorSQL) in the background, then runs the rest of the command line with the
-# SqlClient connection string in CADENA_CONEXION_SQL. With no command it keeps the stand-in running.
+# db/*.sql, the company database of the OLE DB stand-in (stubs/OleDb) and any .sql file named first
+# on the command line, builds and starts the SQL Server stand-in (stubs/ServidorSQL) in the
+# background, then runs the rest of the command line with the SqlClient connection string in
+# CADENA_CONEXION_SQL and the OLE DB one in CADENA_CONEXION_OLEDB. With no command it keeps the
+# stand-in running.
 #   bash iniciar.sh [datos.sql ...] [comando [argumentos ...]]
 set -euo pipefail
 cd "$(dirname "$0")"
@@ -26,7 +28,7 @@ END \$\$;
 CREATE DATABASE $BASE OWNER backend;
 SQL
 export PGPASSWORD=backend
-for ARCHIVO in */db/*.sql; do
+for ARCHIVO in */db/*.sql stubs/OleDb/*.sql; do
    psql -h 127.0.0.1 -p "$PUERTO_PG" -U backend -d "$BASE" -q -v ON_ERROR_STOP=1 -f "$ARCHIVO" >/dev/null
 done
 while [[ "${1:-}" == *.sql ]]; do
@@ -42,8 +44,10 @@ trap 'kill $SERVIDOR 2>/dev/null' EXIT
 until (exec 3<>"/dev/tcp/127.0.0.1/$SERVIDORSQL_PUERTO") 2>/dev/null; do kill -0 $SERVIDOR; sleep 0.5; done
 
 export CADENA_CONEXION_SQL="Data Source=127.0.0.1,$SERVIDORSQL_PUERTO;Initial Catalog=$BASE;User ID=backend;Password=backend;Encrypt=False"
+export CADENA_CONEXION_OLEDB="Provider=PostgreSQL;Data Source=127.0.0.1,$PUERTO_PG;Initial Catalog=$BASE;User ID=backend;Password=backend"
 if [ $# -eq 0 ]; then
    echo "CADENA_CONEXION_SQL=$CADENA_CONEXION_SQL"
+   echo "CADENA_CONEXION_OLEDB=$CADENA_CONEXION_OLEDB"
    wait $SERVIDOR
 fi
 "$@"
