@@ -9,6 +9,11 @@ Module M_Comun
    Public ReadOnly Cadena As String = Environment.GetEnvironmentVariable("CADENA_CONEXION_SQL")
 
    ''' <summary>
+   ''' The OLE DB connection string that iniciar.sh hands on to the tests.
+   ''' </summary>
+   Public ReadOnly CadenaOleDb As String = Environment.GetEnvironmentVariable("CADENA_CONEXION_OLEDB")
+
+   ''' <summary>
    ''' A connection string for calls that validation stops before they reach the database.
    ''' </summary>
    Public Const SinServidor As String = "Data Source=sin servidor"
