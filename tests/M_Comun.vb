@@ -19,6 +19,14 @@ Module M_Comun
    Public Const SinServidor As String = "Data Source=sin servidor"
 
    ''' <summary>
+   ''' The SqlClient connection string with a pool of its own, by name, of one connection that a
+   ''' call waits for at most 3 seconds: after a call that leaves it open, the next one fails.
+   ''' </summary>
+   Public Function CadenaDeUnaConexion(ByVal Nombre As String) As String
+      Return Cadena & ";Application Name=" & Nombre & ";Max Pool Size=1;Connect Timeout=3"
+   End Function
+
+   ''' <summary>
    ''' The code ("1" or "0") of the first row of a DataSet given back by a class.
    ''' </summary>
    Public Function Codigo(ByVal Ds_Datos As DataSet) As String

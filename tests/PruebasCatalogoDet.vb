@@ -46,6 +46,8 @@ Public Class PruebasCatalogoDet
       Fila = Detalle.F_GET_TBL_CATALOGO_DET(Id2, "T", "T", "T", "T", Cadena).Tables(0).Rows(0)
       Assert.Equal(IdCatalogo, CStr(Fila("ID_CATALOGO")))
       Assert.Equal("GR", CStr(Fila("CD_VALOR")))
+      Assert.Equal("El campo: pUSUREG, supera la longitud permitida. Longitud Permitida: 10.<br>",
+                   Mensaje(Detalle.F_SET_UPDATE_TBL_CATALOGO_DET(Id2, IdCatalogo, "Grande", "GR", New String("u"c, 11), "1", Cadena)))
    End Sub
 
    <Fact>
@@ -65,10 +67,12 @@ Public Class PruebasCatalogoDet
    End Sub
 
    <Fact>
-   Public Sub Registrar_UnCatalogoTPasaLaValidacionPeroNoLaConversionADecimal()
-      Dim Resultado = Detalle.F_SET_INSERT_TBL_CATALOGO_DET("T", "Activo", "ACT", "ADMIN", Cadena)
+   Public Sub Registrar_UnCatalogoTPasaLaValidacionPeroNoLaConversionADecimalYDejaLaConexionLibre()
+      Dim Unica = CadenaDeUnaConexion("CatalogoDet")
+      Dim Resultado = Detalle.F_SET_INSERT_TBL_CATALOGO_DET("T", "Activo", "ACT", "ADMIN", Unica)
       Assert.False(IsNumeric(Resultado))
       Assert.Contains("Decimal", Resultado)
+      Assert.Equal("1", Codigo(Detalle.F_SET_UPDATE_STS_TBL_CATALOGO_DET("T", "ADMIN", "2", Unica)))
    End Sub
 
 End Class

@@ -31,9 +31,10 @@ Public Class PruebasCompaniasOleDb
    End Sub
 
    <Fact>
-   Public Sub Esquema_NumericoOVacioSeRechaza()
+   Public Sub Esquema_NumericoOVacioYNumciaNoNumericoSeRechazan()
       For Each Ds_Datos In {Compania.F_RPGET_FAEL037_COMPANIAS("123", SinServidor), Compania.F_RPGET_FAEL047_COMPANIAS_NUMERICO("", SinServidor),
-                            Compania.F_RPGET_FAEL050_COMPANIAS_KEY_NUMERICO("123", "1", SinServidor), Compania.F_RPGET_FAEL050_COMPANIAS_KEY_NUMERICO("COMPANIAS", "", SinServidor)}
+                            Compania.F_RPGET_FAEL050_COMPANIAS_KEY_NUMERICO("123", "1", SinServidor), Compania.F_RPGET_FAEL050_COMPANIAS_KEY_NUMERICO("COMPANIAS", "", SinServidor),
+                            Compania.F_RPGET_FAEL050_COMPANIAS_KEY_NUMERICO("COMPANIAS", "abc", SinServidor)}
          Assert.Equal("0", Codigo(Ds_Datos))
          Assert.Equal("TIPO DE DATO INCORRECTO", Mensaje(Ds_Datos))
       Next
@@ -41,10 +42,7 @@ Public Class PruebasCompaniasOleDb
 
    <Fact>
    Public Sub ErrorDeLaBase_VuelveConCodigoCeroYSuMensaje()
-      Dim Ds_Datos = Compania.F_RPGET_FAEL050_COMPANIAS_KEY_NUMERICO("COMPANIAS", "abc", CadenaOleDb)
-      Assert.Equal("0", Codigo(Ds_Datos))
-      Assert.Equal("invalid input syntax for type numeric: ""ABC""", Mensaje(Ds_Datos))
-      Ds_Datos = Compania.F_FAE017SP("NOEXISTE", CadenaOleDb)
+      Dim Ds_Datos = Compania.F_FAE017SP("NOEXISTE", CadenaOleDb)
       Assert.Equal("0", Codigo(Ds_Datos))
       Assert.Equal("schema ""noexiste"" does not exist", Mensaje(Ds_Datos))
    End Sub

@@ -94,6 +94,13 @@ Public Class PruebasOpcionesUsuarios
    End Sub
 
    <Fact>
+   Public Sub Registrar_UsuarioSinRegistrarLoRechazaLaBaseQueDejaLaConexionLibre()
+      Dim Unica = CadenaDeUnaConexion("OpcionesUsuarios")
+      Assert.Contains("foreign key", Permiso.F_SET_INSERT_TBL_OPCIONES_USUARIOS(NuevaOpcion("huerfana"), "999999", "ADMIN", Unica))
+      Assert.Equal("1", Codigo(Permiso.F_SET_UPDATE_STS_TBL_OPCIONES_USUARIOS("T", "ADMIN", "2", Unica)))
+   End Sub
+
+   <Fact>
    Public Sub Validar_ElEstatusQueAhoraSeEnviaRechazaCeroYDecimales()
       Dim Ds_Datos = Permiso.F_GET_TBL_OPCIONES_USUARIOS("T", "T", "T", "0", SinServidor)
       Assert.Equal("0", Codigo(Ds_Datos))

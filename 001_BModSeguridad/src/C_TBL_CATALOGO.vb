@@ -85,6 +85,7 @@ Public Class C_TBL_CATALOGO
                 Return tableID
 
             Catch ex As Exception
+                connection.Close()
                 str_mensaje = ex.Message
                 Return str_mensaje
             End Try

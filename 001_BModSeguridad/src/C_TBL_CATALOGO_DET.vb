@@ -86,6 +86,7 @@ Public Class C_TBL_CATALOGO_DET
                 str_IdRetorno = Convert.ToString(sqlcm.Parameters("@POU_ID_CATALOGO_DET").Value)
                 Return str_IdRetorno
             Catch ex As Exception
+                sqlcn.Close()
                 ' Returns the raw exception text in place of an id, with no prefix or code.
                 str_mensaje = ex.Message
                 Return str_mensaje
@@ -477,6 +478,26 @@ Public Class C_TBL_CATALOGO_DET
             If pCD_VALOR <> "T" Then
                 If pCD_VALOR.Length > 50 Then
                     str_Resultado = str_Resultado + "El campo: pCD_VALOR, supera la longitud permitida. Longitud Permitida: 50." + "<br>"
+                End If
+            End If
+            If pUSUREG <> "T" Then
+                If pUSUREG = "" Or pUSUREG = " " Then
+                    str_Resultado = str_Resultado + "El campo: pUSUREG, no acepta valor blanco o espacio. <br>"
+                End If
+            End If
+            If pUSUREG <> "T" Then
+                If IsNumeric(pUSUREG) = True Then
+                    str_Resultado = str_Resultado + "El campo: pUSUREG, solo se aceptan valores texto. <br>"
+                End If
+            End If
+            If pUSUREG <> "T" Then
+                If pUSUREG = "0" Then
+                    str_Resultado = str_Resultado + "El campo: pUSUREG, no acepta valor CERO (0). <br>"
+                End If
+            End If
+            If pUSUREG <> "T" Then
+                If pUSUREG.Length > 10 Then
+                    str_Resultado = str_Resultado + "El campo: pUSUREG, supera la longitud permitida. Longitud Permitida: 10." + "<br>"
                 End If
             End If
             If pSTATUS <> "T" Then

@@ -33,7 +33,7 @@ Public Class C_TBL_COMPANIAS
             Return Validar.CreaDataSetError("0", Err)
         Catch ex As Exception
             Dim Err As String = ex.Message
-            Conexion.Close()
+            If Conexion IsNot Nothing Then Conexion.Close()
             Return Validar.CreaDataSetError("0", Err)
         End Try
     End Function
@@ -84,7 +84,7 @@ Public Class C_TBL_COMPANIAS
             Return Validar.CreaDataSetError("0", Err)
         Catch ex As Exception
             Dim Err As String = ex.Message
-            Conexion.Close()
+            If Conexion IsNot Nothing Then Conexion.Close()
             Return Validar.CreaDataSetError("0", Err)
         End Try
     End Function
@@ -132,7 +132,7 @@ Public Class C_TBL_COMPANIAS
             Return Validar.CreaDataSetError("0", Err)
         Catch ex As Exception
             Dim Err As String = ex.Message
-            Conexion.Close()
+            If Conexion IsNot Nothing Then Conexion.Close()
             Return Validar.CreaDataSetError("0", Err)
         End Try
     End Function
@@ -142,9 +142,8 @@ Public Class C_TBL_COMPANIAS
     Private Function Validar_Datos_RPGET_FAEL050_COMPANIAS_KEY_NUMERICO(ByVal EsquemaSP As String, ByVal Numcia As String) As Integer
         If EsquemaSP <> "" And Numcia <> "" Then
             Try
-                ' And binds tighter than Or in VB, so this reads as (schema not numeric) Or
-                ' (schema is "T" And Numcia numeric) Or (Numcia is "T").
-                If IsNumeric(Trim(EsquemaSP)) = False Or Trim(UCase(EsquemaSP)) = "T" And IsNumeric(Trim(Numcia)) = True Or Trim(UCase(Numcia)) = "T" Then
+                ' The schema must be non-numeric or "T", and Numcia numeric or "T".
+                If (IsNumeric(Trim(EsquemaSP)) = False Or Trim(UCase(EsquemaSP)) = "T") And (IsNumeric(Trim(Numcia)) = True Or Trim(UCase(Numcia)) = "T") Then
                     Return 1 'Datos correctos
                 Else
                     Return 2 'Tipo de dato incorrecto
@@ -179,7 +178,7 @@ Public Class C_TBL_COMPANIAS
             Return Validar.CreaDataSetError("0", Err)
         Catch ex As Exception
             Dim Err As String = ex.Message
-            Conexion.Close()
+            If Conexion IsNot Nothing Then Conexion.Close()
             Return Validar.CreaDataSetError("0", Err)
         End Try
     End Function

@@ -115,6 +115,7 @@ Public Class C_TBL_MODULO
                 ' ending in "<br>".
                 Return vCode
             Catch ex As Exception
+                cncTBL.Close()
                 Return ex.Message
             End Try
         Else
@@ -532,6 +533,28 @@ Public Class C_TBL_MODULO
                 End If
             End If
 
+
+            If pMOD_USUARIOREGISTRO <> "T" Then
+                If pMOD_USUARIOREGISTRO = "" Or pMOD_USUARIOREGISTRO = " " Then
+                    vMsnError += "El campo: pMOD_USUARIOREGISTRO, no acepta valor blanco o espacio. <br>"
+                End If
+                If pMOD_USUARIOREGISTRO <> "T" Then
+                    If IsNumeric(pMOD_USUARIOREGISTRO) Then
+                        vMsnError += "El campo: pMOD_USUARIOREGISTRO, solo se aceptan valores texto. <br>"
+                    End If
+                End If
+                If pMOD_USUARIOREGISTRO <> "T" Then
+                    If pMOD_USUARIOREGISTRO = "0" Then
+                        vMsnError += "El campo: pMOD_USUARIOREGISTRO, no acepta valor CERO (0). <br>"
+                    End If
+                End If
+
+                If pMOD_USUARIOREGISTRO <> "T" Then
+                    If pMOD_USUARIOREGISTRO.Length > 30 Then
+                        vMsnError += "El campo: pMOD_USUARIOREGISTRO, supera la longitud permitida. Longitud Permitida: 30.<br>"
+                    End If
+                End If
+            End If
 
             If pMOD_STATUS <> "T" Then
                 If pMOD_STATUS = "" Or pMOD_STATUS = " " Then

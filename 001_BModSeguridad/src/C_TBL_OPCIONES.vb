@@ -93,9 +93,9 @@ Public Class C_TBL_OPCIONES
         ' Unlike the other methods, values here go in as typed parameters instead of inside
         ' command text, so no quote doubling is done.
         If strRetorno = "" Then
+            Dim cnxConexion As New SqlConnection
             Try
                 'ejecuta el llamado al SP y recupera el ID_OPCION creado, para devolverlo
-                Dim cnxConexion As New SqlConnection
                 Dim cmdComando As New SqlCommand
                 Dim prmParametro As New SqlParameter
 
@@ -167,6 +167,7 @@ Public Class C_TBL_OPCIONES
                 Return str_return
 
             Catch ex As Exception
+                cnxConexion.Close()
                 str_Mensaje = ex.Message
                 Return (str_Mensaje)
             End Try
@@ -733,6 +734,31 @@ Public Class C_TBL_OPCIONES
                 End If
             End If
 
+
+            '' Validacion para el campo pOPC_USUARIO
+            If pOPC_USUARIO <> "T" Then
+                If pOPC_USUARIO = "" Or pOPC_USUARIO = " " Then
+                    strRetorno = strRetorno + "El campo: pOPC_USUARIO, no acepta valor blanco o espacio. <br>"
+                End If
+            End If
+
+            If pOPC_USUARIO <> "T" Then
+                If IsNumeric(pOPC_USUARIO) = True Then
+                    strRetorno = strRetorno + "El campo: pOPC_USUARIO, solo se aceptan valores texto. <br>"
+                End If
+            End If
+
+            If pOPC_USUARIO <> "T" Then
+                If pOPC_USUARIO = "0" Then
+                    strRetorno = strRetorno + "El campo: pOPC_USUARIO, no acepta valor CERO (0). <br>"
+                End If
+            End If
+
+            If pOPC_USUARIO <> "T" Then
+                If pOPC_USUARIO.Length > 30 Then
+                    strRetorno = strRetorno + "El campo: pOPC_USUARIO, supera la longitud permitida. Longitud Permitida: 30.<br>"
+                End If
+            End If
 
             '' Validacion para el campo pOPC_STATUS
             If pOPC_STATUS <> "T" Then

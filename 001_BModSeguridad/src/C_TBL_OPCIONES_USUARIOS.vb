@@ -43,8 +43,8 @@ Public Class C_TBL_OPCIONES_USUARIOS
         mensaje = Validar_Datos_Insert_TBL_OPCIONES_USUARIOS(pID_OPCION, pID_NUMUSR, pOPCU_USUARIO)
         'Sino Hay error de Validacion Traemos datos
         If mensaje = "" Then
+            Dim sqlConexion As New SqlClient.SqlConnection
             Try
-                Dim sqlConexion As New SqlClient.SqlConnection
                 Dim cmdGrabarJabas As New SqlClient.SqlCommand
                 Dim prmParameter As New SqlClient.SqlParameter
                 Dim pstrValorRegreso As String
@@ -95,6 +95,7 @@ Public Class C_TBL_OPCIONES_USUARIOS
                 Return pstrValorRegreso
 
             Catch ex As Exception
+                sqlConexion.Close()
                 str_mensaje = ex.Message
 
                 Return str_mensaje

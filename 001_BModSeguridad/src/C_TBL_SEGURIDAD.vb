@@ -111,6 +111,7 @@ Public Class C_TBL_SEGURIDAD
                 Existe = Convert.ToString(Cmd.Parameters("@POU_ID_NUMUSR").Value)
                 Return Existe
             Catch ex As Exception
+                Conexion.Close()
                 str_mensaje = ex.Message
                 Return str_mensaje
             End Try
@@ -220,7 +221,7 @@ Public Class C_TBL_SEGURIDAD
             If pID_NUMUSR <> "T" Then
                 ' IsNumeric accepts "2.5" and Val("-3") is -3, so decimals and negatives get past
                 ' the numeric check and are caught only here and in the check above.
-                If pID_NUMUSR.IndexOf(".", 0) > 0 Then
+                If pID_NUMUSR.IndexOf(".", 0) >= 0 Then
                     Final = Final & "El campo: pID_NUMUSR, no se aceptan valores decimales. <br>"
                 End If
             End If
@@ -328,7 +329,7 @@ Public Class C_TBL_SEGURIDAD
                 End If
             End If
             If pSEG_STATUS <> "T" Then
-                If pSEG_STATUS.IndexOf(".", 0) > 0 Then
+                If pSEG_STATUS.IndexOf(".", 0) >= 0 Then
                     Final = Final & "El campo: pSEG_STATUS, no se aceptan valores decimales. <br>"
                 End If
             End If

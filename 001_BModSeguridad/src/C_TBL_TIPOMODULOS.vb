@@ -69,6 +69,7 @@ Public Class C_TBL_TIPOMODULOS
                 str_Valor_De_Salida = Convert.ToString(cmd.Parameters("@POU_ID_TIPOMODULO").Value)
                 Return str_Valor_De_Salida
             Catch ex As Exception
+                sqlConnection1.Close()
                 str_mensaje = ex.Message
                 Return str_mensaje
             End Try
