@@ -65,7 +65,9 @@ Public Class PruebasCompanias
 
    <Fact>
    Public Sub Registrar_LaBaseRechazaDivisionInexistenteYClaveRepetidaEnLaDivision()
-      Assert.Contains("foreign key", Compania.F_SET_INSERT_TBL_COMPANIAS("ZZZ", "1", "Sin division", "logo.png", "fb.com/z", "x.com/z", "z.mx", "", "", "", "", "ADMIN", Cadena))
+      Dim Unica = CadenaDeUnaConexion("Companias")
+      Assert.Contains("foreign key", Compania.F_SET_INSERT_TBL_COMPANIAS("ZZZ", "1", "Sin division", "logo.png", "fb.com/z", "x.com/z", "z.mx", "", "", "", "", "ADMIN", Unica))
+      Assert.Equal("1", Codigo(Compania.F_SET_UPDATE_STS_TBL_COMPANIAS("T", "ADMIN", "2", Unica)))
       Registrar("9", "Jugueteria")
       Assert.Contains("duplicate key", Registrar("9", "Otra"))
    End Sub

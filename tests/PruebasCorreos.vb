@@ -99,8 +99,9 @@ Public Class PruebasCorreos
    End Sub
 
    <Fact>
-   Public Sub Buscar_RechazaTelefonoNumericoQueRegistrarAcepta()
-      Assert.Equal("El campo: pCR_TELEFONO, solo se aceptan valores texto. <br>", Mensaje(Correos.F_GET_TBL_CORREOS("T", "T", "T", "T", "T", "5512345678", "T", "T", "T", "T", Cadena)))
+   Public Sub Buscar_PorElTelefonoNumericoQueRegistrarAceptaDevuelveElCorreo()
+      Dim Id = NuevoCorreo("Por telefono")
+      Assert.Equal(Id, CStr(Correos.F_GET_TBL_CORREOS("T", "T", "T", "T", "T", "5512345678", "T", "Por telefono", "T", "T", Cadena).Tables(0).Rows.Cast(Of DataRow).Single()("ID_CORREO")))
    End Sub
 
    <Fact>

@@ -51,8 +51,10 @@ Public Class PruebasDivisiones
    <Fact>
    Public Sub LaBaseRechazaClaveRepetidaEIdDeTextoYConTNoCambiaNinguna()
       Division.F_SET_INSERT_TBL_DIVISIONES("D08", "Pacifico", "ADMIN", Cadena)
-      Assert.Contains("duplicate key", Division.F_SET_INSERT_TBL_DIVISIONES("D08", "Otra", "ADMIN", Cadena))
-      ' The update does not validate the id, so text reaches the numeric column.
+      Dim Unica = CadenaDeUnaConexion("Divisiones")
+      Assert.Contains("duplicate key", Division.F_SET_INSERT_TBL_DIVISIONES("D08", "Otra", "ADMIN", Unica))
+      Assert.Equal("1", Codigo(Division.F_SET_UPDATE_STS_TBL_DIVISIONES("T", "ADMIN", "2", Unica)))
+      ' The update's id rules have no numeric check, so text reaches the numeric column.
       Dim Ds_Datos = Division.F_SET_UPDATE_TBL_DIVISIONES("abc", "D09", "Sureste", "ADMIN", "1", Cadena)
       Assert.Equal("0", Codigo(Ds_Datos))
       Assert.Contains("invalid input syntax for type numeric: ""abc""", Mensaje(Ds_Datos))

@@ -62,6 +62,13 @@ Public Class PruebasImagenesHome
    End Sub
 
    <Fact>
+   Public Sub Registrar_CompaniaSinRegistrarLaRechazaLaBaseQueDejaLaConexionLibre()
+      Dim Unica = CadenaDeUnaConexion("ImagenesHome")
+      Assert.Contains("foreign key", Imagen.F_SET_INSERT_TBL_IMAGENES_HOME("IMH", "99", "1", "https://img/sin.png", "ADMIN", Unica))
+      Assert.Equal("1", Codigo(Imagen.F_SET_UPDATE_STS_TBL_IMAGENES_HOME("T", "ADMIN", "2", Unica)))
+   End Sub
+
+   <Fact>
    Public Sub Actualizar_CompaniaDeTextoLaRechazaLaBase()
       Dim Id = Imagen.F_SET_INSERT_TBL_IMAGENES_HOME("IMH", "1", "1", "https://img/ocho.png", "ADMIN", Cadena)
       Dim Ds_Datos = Imagen.F_SET_UPDATE_TBL_IMAGENES_HOME(Id, "IMH", "abc", "1", "https://img/nueve.png", "ADMIN", "1", Cadena)

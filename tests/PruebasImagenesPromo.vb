@@ -52,10 +52,12 @@ Public Class PruebasImagenesPromo
    End Sub
 
    <Fact>
-   Public Sub Registrar_TipoDeTextoFallaAlConvertirseADecimalSinDarId()
-      Dim Respuesta = Imagen.F_SET_INSERT_TBL_IMAGENES_PROMO("IMP", "1", "abc", "https://promo/ocho.png", "ADMIN", Cadena)
+   Public Sub Registrar_TipoDeTextoFallaAlConvertirseADecimalSinDarIdYDejaLaConexionLibre()
+      Dim Unica = CadenaDeUnaConexion("ImagenesPromo")
+      Dim Respuesta = Imagen.F_SET_INSERT_TBL_IMAGENES_PROMO("IMP", "1", "abc", "https://promo/ocho.png", "ADMIN", Unica)
       Assert.False(IsNumeric(Respuesta))
       Assert.Contains("Decimal", Respuesta)
+      Assert.Equal("1", Codigo(Imagen.F_SET_UPDATE_STS_TBL_IMAGENES_PROMO("T", "ADMIN", "2", Unica)))
    End Sub
 
    <Fact>

@@ -57,6 +57,12 @@ Public Class PruebasSucursales
    End Sub
 
    <Fact>
+   Public Sub Registrar_GuardaLos500CaracteresDeLaLiga()
+      Dim Liga = "https://maps/" & New String("r"c, 487)
+      Assert.Equal(Liga, CStr(Buscar(Registrar("10", "Periferico", Liga)).Tables(0).Rows(0)("SUC_URL_GOOGLE_MAPS")))
+   End Sub
+
+   <Fact>
    Public Sub ActualizarLiga_CambiaSoloLaLigaYGuardaLos500Caracteres()
       Dim Id = Registrar("8", "Centro", "https://maps/viejo")
       Dim Liga = "https://maps/" & New String("x"c, 487)

@@ -36,10 +36,10 @@ Public Class PruebasTitular
    Public Sub Actualizar_CambiaSoloElTitularDeEseId()
       Dim Id1 = NuevoTitular("Diego")
       Dim Id2 = NuevoTitular("Elena")
-      Assert.Equal("1", Mensaje(Titular.F_SET_UPDATE_TBL_TITULAR(Id1, "200", "3", "MENSUAL", "VENTAS", "GERENTE", "Daniel", "RUIZ", "SOTO", "55-1234", "daniel@correo.mx", "TRF", "1", "ADMIN", "3", Cadena)))
+      Assert.Equal("1", Mensaje(Titular.F_SET_UPDATE_TBL_TITULAR(Id1, "200", "3", "MENSUAL", "VENTAS", "GERENTE", "Daniel", "RUIZ", "SOTO", "5599887766", "daniel@correo.mx", "TRF", "1", "ADMIN", "3", Cadena)))
       Dim Fila = Buscar(Id1).Tables(0).Rows(0)
       Assert.Equal("Daniel", CStr(Fila("TIT_NOMBRE")))
-      Assert.Equal("55-1234", CStr(Fila("TIT_TELEFONO")))
+      Assert.Equal("5599887766", CStr(Fila("TIT_TELEFONO")))
       Assert.Equal(3, CInt(Fila("IP_STATUS")))
       Assert.Equal("Elena", CStr(Buscar(Id2).Tables(0).Rows(0)("TIT_NOMBRE")))
    End Sub
@@ -69,9 +69,10 @@ Public Class PruebasTitular
    End Sub
 
    <Fact>
-   Public Sub Telefono_NumericoAlRegistrarYTextoAlBuscarConLimiteDeDiezAlActualizarContacto()
+   Public Sub Telefono_NumericoAlRegistrarBuscarYActualizarConLimiteDeDiezAlActualizarContacto()
       Assert.Equal("El campo: pTIT_TELEFONO, solo se aceptan valores númericos. <br>", Titular.F_SP_SET_INSERT_TBL_TITULAR("100", "2", "QUINCENAL", "5", "SISTEMAS", "ANALISTA", "Ana", "PEREZ", "LOPEZ", "55-1234", "ana@correo.mx", "NOM", "1", "ADMIN", Cadena))
-      Assert.Equal("El campo: pTIT_TELEFONO, solo se aceptan valores texto. <br>", Mensaje(Titular.F_GET_TBL_TITULAR("T", "T", "T", "T", "T", "T", "T", "T", "T", "5512345678", "T", "T", "T", "T", "T", Cadena)))
+      Assert.Equal("El campo: pTIT_TELEFONO, solo se aceptan valores númericos. <br>", Mensaje(Titular.F_GET_TBL_TITULAR("T", "T", "T", "T", "T", "T", "T", "T", "T", "55-1234", "T", "T", "T", "T", "T", Cadena)))
+      Assert.Equal("El campo: pTIT_TELEFONO, solo se aceptan valores númericos. <br>", Mensaje(Titular.F_SET_UPDATE_TBL_TITULAR("1", "200", "3", "MENSUAL", "VENTAS", "GERENTE", "Ana", "RUIZ", "SOTO", "55-1234", "ana@correo.mx", "TRF", "1", "ADMIN", "3", Cadena)))
       Assert.Equal("El campo: p@TELEFONO, supera la longitud permitida. Longitud Permitida: 10.<br>", Mensaje(Titular.F_SP_UPDATE_TITULAR("1", "55123456789", "ana@correo.mx", "Hola", "Hola", Cadena)))
    End Sub
 
@@ -81,6 +82,14 @@ Public Class PruebasTitular
       Dim Ds_Datos = Buscar("T", CompaniaNomina:="abc")
       Assert.Equal("0", Codigo(Ds_Datos))
       Assert.Contains("invalid input syntax for type numeric: ""abc""", Mensaje(Ds_Datos))
+      Assert.DoesNotContain("Password", Mensaje(Ds_Datos))
+   End Sub
+
+   <Fact>
+   Public Sub Registrar_TEnElIdATransferirLaRechazaLaBaseQueDejaLaConexionLibre()
+      Dim Unica = CadenaDeUnaConexion("Titular")
+      Assert.Contains("invalid input syntax for type numeric: ""T""", Titular.F_SP_SET_INSERT_TBL_TITULAR("100", "2", "QUINCENAL", "5", "SISTEMAS", "ANALISTA", "Julia", "PEREZ", "LOPEZ", "5512345678", "julia@correo.mx", "NOM", "T", "ADMIN", Unica))
+      Assert.Equal("1", Codigo(Titular.F_SET_UPDATE_STS_TBL_TITULAR("T", "ADMIN", "2", Unica)))
    End Sub
 
 End Class

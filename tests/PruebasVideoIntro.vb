@@ -53,6 +53,21 @@ Public Class PruebasVideoIntro
    End Sub
 
    <Fact>
+   Public Sub Registrar_DivisionSinRegistrarLaRechazaLaBaseQueDejaLaConexionLibre()
+      Dim Unica = CadenaDeUnaConexion("VideoIntro")
+      Assert.Contains("foreign key", Video.F_SET_INSERT_TBL_VIDEO_INTRO("ZZZ", "https://videos/sin.mp4", "ADMIN", Unica))
+      Assert.Equal("1", Codigo(Video.F_SET_UPDATE_STS_TBL_VIDEO_INTRO("T", "ADMIN", "2", Unica)))
+   End Sub
+
+   <Fact>
+   Public Sub Buscar_ErrorDeLaBaseVuelveSinLaCadenaDeConexion()
+      Dim Ds_Datos = Video.F_GET_TBL_VIDEO_INTRO("T", "T", "T", "abc", Cadena)
+      Assert.Equal("0", Codigo(Ds_Datos))
+      Assert.Contains("invalid input syntax for type numeric: ""abc""", Mensaje(Ds_Datos))
+      Assert.DoesNotContain("Password", Mensaje(Ds_Datos))
+   End Sub
+
+   <Fact>
    Public Sub Registrar_ClaveYLigaLargasSeRechazanConAmbosMensajes()
       Assert.Equal("El campo: pCVE_DIVISION, supera la longitud permitida. Longitud Permitida: 3.<br>" &
                    "El campo: pVID_URL_VIDEO, supera la longitud permitida. Longitud Permitida: 300.<br>",

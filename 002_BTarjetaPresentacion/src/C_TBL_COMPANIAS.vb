@@ -167,8 +167,8 @@ Public Class C_TBL_COMPANIAS
                 Elem_SQLParametro.Direction = ParameterDirection.Output
                 Cms_Comando.Parameters.Add(Elem_SQLParametro)
 
-                ' The connection is opened just before execution and closed right after it on
-                ' success, so it is held only for this call.
+                ' The connection is opened just before execution and closed right after it, or in
+                ' the Catch on failure, so it is held only for this call.
                 Cnx_Variables.Open()
                 Cms_Comando.ExecuteNonQuery()
                 Cnx_Variables.Close()
@@ -181,6 +181,7 @@ Public Class C_TBL_COMPANIAS
                 Return str_IdCatalogo
 
             Catch ex As Exception
+                Cnx_Variables.Close()
 
                 str_mensaje = ex.Message
                 Return str_mensaje

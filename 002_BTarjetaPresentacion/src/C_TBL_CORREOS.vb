@@ -103,6 +103,7 @@ Public Class C_TBL_CORREOS
                 Return srt_RepID
 
             Catch ex As Exception
+                cnx_cadeconexion.Close()
                 str_mensaje = ex.Message
                 Return str_mensaje
             End Try
@@ -179,7 +180,6 @@ Public Class C_TBL_CORREOS
             If pCR_APEPAT <> "T" Then If pCR_APEPAT = "0" Then str_Resultado += "El campo: pCR_APEPAT, no acepta valor CERO (0). <br>"
             If pCR_APEPAT <> "T" Then If pCR_APEPAT.Length > 100 Then str_Resultado += "El campo: pCR_APEPAT, supera la longitud permitida. Longitud Permitida: 100.<br>"
             If pCR_TELEFONO <> "T" Then If pCR_TELEFONO = "" Or pCR_TELEFONO = " " Then str_Resultado += "El campo: pCR_TELEFONO, no acepta valor blanco o espacio. <br>"
-            If pCR_TELEFONO <> "T" Then If IsNumeric(pCR_TELEFONO) = True Then str_Resultado += "El campo: pCR_TELEFONO, solo se aceptan valores texto. <br>"
             If pCR_TELEFONO <> "T" Then If pCR_TELEFONO = "0" Then str_Resultado += "El campo: pCR_TELEFONO, no acepta valor CERO (0). <br>"
             If pCR_TELEFONO <> "T" Then If pCR_TELEFONO.Length > 10 Then str_Resultado += "El campo: pCR_TELEFONO, supera la longitud permitida. Longitud Permitida: 10.<br>"
             If pCR_MAIL <> "T" Then If pCR_MAIL = "" Or pCR_MAIL = " " Then str_Resultado += "El campo: pCR_MAIL, no acepta valor blanco o espacio. <br>"
@@ -413,6 +413,7 @@ Public Class C_TBL_CORREOS
                 Return srt_RepID
 
             Catch ex As Exception
+                cnx_cadeconexion.Close()
                 str_mensaje = ex.Message
                 Return str_mensaje
             End Try
@@ -662,6 +663,7 @@ Public Class C_TBL_CORREOS
                 Return srt_RepID
 
             Catch ex As Exception
+                cnx_cadeconexion.Close()
                 str_mensaje = ex.Message
                 Return str_mensaje
             End Try

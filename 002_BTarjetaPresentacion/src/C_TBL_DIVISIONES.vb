@@ -188,6 +188,7 @@ Public Class C_TBL_DIVISIONES
                 Return str_ID_Insertado
 
             Catch ex As Exception
+                obj_ConeccionSQL.Close()
                 M_Variables.str_mensaje = ex.Message
                 Return M_Variables.str_mensaje
             End Try
@@ -291,13 +292,36 @@ Public Class C_TBL_DIVISIONES
     End Function
 
     ''' <summary>
-    ''' Key, description and status follow the same rules as the GET validator, and messages
-    ''' accumulate the same way.
+    ''' Key, description and status follow the same rules as the GET validator, id and user those
+    ''' of the status update, and messages accumulate the same way.
     ''' </summary>
     Private Function Validar_Datos_Update_TBL_DIVISIONES(ByVal pID_DIVISION As String, ByVal pCVE_DIVISION As String, ByVal pDIV_DESCRIP_DIVISION As String, ByVal pDIV_USUARIOREGISTRO As String, ByVal pDIV_STATUS As String) As String
 
         Dim str_mensaje As String = ""
         Try
+
+            If pID_DIVISION <> "T" Then
+                If pID_DIVISION = "" Or pID_DIVISION = " " Then
+                    str_mensaje = str_mensaje & "El campo: pID_DIVISION, no acepta valor blanco o espacio. " & "<br>"
+                End If
+            End If
+            If pID_DIVISION <> "T" Then
+                If pID_DIVISION = "0" Then
+                    str_mensaje = str_mensaje & "El campo: pID_DIVISION, no acepta valor CERO (0). " & "<br>"
+                End If
+            End If
+            If pID_DIVISION <> "T" Then
+                ' Val stops at the first non-numeric character, so "12abc" counts as 12 and
+                ' passes.
+                If Val(pID_DIVISION) < 0 Then
+                    str_mensaje = str_mensaje & "El campo: pID_DIVISION, no se aceptan valores negativos. " & "<br>"
+                End If
+            End If
+            If pID_DIVISION <> "T" Then
+                If pID_DIVISION.IndexOf(".", 0) > 0 Then
+                    str_mensaje = str_mensaje & "El campo: pID_DIVISION, no se aceptan valores decimales. " & "<br>"
+                End If
+            End If
 
             If pCVE_DIVISION <> "T" Then
                 If pCVE_DIVISION = "" Or pCVE_DIVISION = " " Then
@@ -328,6 +352,22 @@ Public Class C_TBL_DIVISIONES
             If pDIV_DESCRIP_DIVISION <> "T" Then
                 If pDIV_DESCRIP_DIVISION.Length > 50 Then
                     str_mensaje = str_mensaje & "El campo: pDIV_DESCRIP_DIVISION, supera la longitud permitida. Longitud Permitida: 50." & "<br>"
+                End If
+            End If
+
+            If pDIV_USUARIOREGISTRO <> "T" Then
+                If pDIV_USUARIOREGISTRO = "" Or pDIV_USUARIOREGISTRO = " " Then
+                    str_mensaje = str_mensaje & "El campo: pDIV_USUARIOREGISTRO, no acepta valor blanco o espacio. " & "<br>"
+                End If
+            End If
+            If pDIV_USUARIOREGISTRO <> "T" Then
+                If pDIV_USUARIOREGISTRO = "0" Then
+                    str_mensaje = str_mensaje & "El campo: pDIV_USUARIOREGISTRO, no acepta valor CERO (0). " & "<br>"
+                End If
+            End If
+            If pDIV_USUARIOREGISTRO <> "T" Then
+                If pDIV_USUARIOREGISTRO.Length > 30 Then
+                    str_mensaje = str_mensaje & "El campo: pDIV_USUARIOREGISTRO, supera la longitud permitida. Longitud Permitida: 30." & "<br>"
                 End If
             End If
 

@@ -72,6 +72,7 @@ Public Class C_TBL_IMAGENES_HOME
 
                 Return str_respuesta
             Catch ex As Exception
+                StoredProcedureConnection.Close()
                 str_mensaje = ex.Message
                 Return str_mensaje
             End Try

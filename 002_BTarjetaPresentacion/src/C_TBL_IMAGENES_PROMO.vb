@@ -123,6 +123,7 @@ Public Class C_TBL_IMAGENES_PROMO
                 Return VAL_ID_IMAGENES_PROMO
 
             Catch ex As Exception
+                sqlConnection.Close()
                 str_mensaje = ex.Message
                 Return str_mensaje
             End Try

@@ -214,7 +214,7 @@ Public Class C_TBL_SUCURSALES
                 dtr_parametro.Value = pSUC_ESTADO
                 SQLcms.Parameters.Add(dtr_parametro)
 
-                dtr_parametro = New SqlClient.SqlParameter("@PIN_SUC_URL_GOOGLE_MAPS", SqlDbType.NVarChar, 300)
+                dtr_parametro = New SqlClient.SqlParameter("@PIN_SUC_URL_GOOGLE_MAPS", SqlDbType.NVarChar, 500)
                 dtr_parametro.Direction = ParameterDirection.Input
                 dtr_parametro.Value = pSUC_URL_GOOGLE_MAPS
                 SQLcms.Parameters.Add(dtr_parametro)
@@ -248,6 +248,7 @@ Public Class C_TBL_SUCURSALES
                 Return str_resp_SP
 
             Catch ex As Exception
+                SQLconx.Close()
                 ' The exception message is returned through the same String that carries the id on
                 ' success.
                 str_mensaje = ex.Message
@@ -1249,6 +1250,25 @@ Public Class C_TBL_SUCURSALES
                 End If
             End If
 
+            'validar campo: pSUC_USUARIOREGISTRO
+            If pSUC_USUARIOREGISTRO <> "T" Then
+                If pSUC_USUARIOREGISTRO = "" Or pSUC_USUARIOREGISTRO = " " Then
+                    str_Resultado &= "El campo: pSUC_USUARIOREGISTRO, no acepta valor blanco o espacio. <br>"
+                End If
+
+                If pSUC_USUARIOREGISTRO <> "T" Then
+                    If pSUC_USUARIOREGISTRO = "0" Then
+                        str_Resultado &= "El campo: pSUC_USUARIOREGISTRO, no acepta valor CERO (0). <br>"
+                    End If
+                End If
+
+                If pSUC_USUARIOREGISTRO <> "T" Then
+                    If pSUC_USUARIOREGISTRO.Length > 30 Then
+                        str_Resultado &= "El campo: pSUC_USUARIOREGISTRO, supera la longitud permitida. Longitud Permitida: 30.<br>"
+                    End If
+                End If
+            End If
+
             'validar campo: pSUC_STATUS
             If pSUC_STATUS <> "T" Then
                 If pSUC_STATUS = "" Or pSUC_STATUS = " " Then
@@ -1467,8 +1487,8 @@ Public Class C_TBL_SUCURSALES
                                                          ByVal pSUC_USUARIOREGISTRO As String,
                                                          ByVal pSUC_STATUS As String) As String
 
-        ' The keys, link and status are checked with the same rules as the full update. The link
-        ' may have up to 500 characters.
+        ' The keys, link, user and status are checked with the same rules as the full update. The
+        ' link may have up to 500 characters.
         Dim str_Resultado, str_Comparacion As String
 
         str_Resultado = ""
@@ -1580,6 +1600,25 @@ Public Class C_TBL_SUCURSALES
                     ' The link allows 500 characters here as well, and an empty link passes.
                     If pSUC_URL_GOOGLE_MAPS.Length > 500 Then
                         str_Resultado &= "El campo: pSUC_URL_GOOGLE_MAPS, supera la longitud permitida. Longitud Permitida: 500.<br>"
+                    End If
+                End If
+            End If
+
+            'validar campo: pSUC_USUARIOREGISTRO
+            If pSUC_USUARIOREGISTRO <> "T" Then
+                If pSUC_USUARIOREGISTRO = "" Or pSUC_USUARIOREGISTRO = " " Then
+                    str_Resultado &= "El campo: pSUC_USUARIOREGISTRO, no acepta valor blanco o espacio. <br>"
+                End If
+
+                If pSUC_USUARIOREGISTRO <> "T" Then
+                    If pSUC_USUARIOREGISTRO = "0" Then
+                        str_Resultado &= "El campo: pSUC_USUARIOREGISTRO, no acepta valor CERO (0). <br>"
+                    End If
+                End If
+
+                If pSUC_USUARIOREGISTRO <> "T" Then
+                    If pSUC_USUARIOREGISTRO.Length > 30 Then
+                        str_Resultado &= "El campo: pSUC_USUARIOREGISTRO, supera la longitud permitida. Longitud Permitida: 30.<br>"
                     End If
                 End If
             End If

@@ -96,6 +96,7 @@ Public Class C_TBL_TARJETA
 
                 Return ID_VALOR
             Catch ex As Exception
+                cnn.Close()
 
                 str_mensaje = ex.Message
 

@@ -363,10 +363,10 @@ Public Class C_TBL_TITULAR
                 End If
             End If
             If pTIT_TELEFONO <> "T" Then
-                ' In this validator the phone is a text field, so a digits-only value such as
-                ' "5512345678" is rejected.
-                If IsNumeric(pTIT_TELEFONO) = True Then
-                    Respuesta = Respuesta + "El campo: pTIT_TELEFONO, solo se aceptan valores texto. <br>"
+                ' As on insert, the phone must be numeric, so "5512345678" passes and "55-1234" is
+                ' rejected.
+                If IsNumeric(pTIT_TELEFONO) = False Then
+                    Respuesta = Respuesta + "El campo: pTIT_TELEFONO, solo se aceptan valores númericos. <br>"
                 End If
             End If
             If pTIT_TELEFONO <> "T" Then
@@ -698,10 +698,9 @@ Public Class C_TBL_TITULAR
                 End If
             End If
             If pTIT_TELEFONO <> "T" Then
-                ' As in the lookup, a digits-only phone is rejected here because the phone is
-                ' checked as text.
-                If IsNumeric(pTIT_TELEFONO) = True Then
-                    Respuesta = Respuesta + "El campo: pTIT_TELEFONO, solo se aceptan valores texto. <br>"
+                ' As in the lookup and on insert, the phone must be numeric.
+                If IsNumeric(pTIT_TELEFONO) = False Then
+                    Respuesta = Respuesta + "El campo: pTIT_TELEFONO, solo se aceptan valores númericos. <br>"
                 End If
             End If
             If pTIT_TELEFONO <> "T" Then
@@ -1141,6 +1140,7 @@ Public Class C_TBL_TITULAR
                 Consecutivo = rdConsecutivo
                 Return Consecutivo
             Catch ex As Exception
+                conexionSql.Close()
                 ' An exception message is returned as plain text with no <br>, unlike the
                 ' validation messages.
                 str_mensaje = ex.Message

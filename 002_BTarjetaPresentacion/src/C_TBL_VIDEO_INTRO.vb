@@ -109,6 +109,7 @@ Public Class C_TBL_VIDEO_INTRO
             Return resultado
 
          Catch ex As Exception
+            Cn_ConexionSql.Close()
             str_mensaje = ex.Message
             Return str_mensaje
          End Try
@@ -131,7 +132,6 @@ Public Class C_TBL_VIDEO_INTRO
                                        ) As DataSet
 
       Dim Ds_Datos As New DataSet
-      ' pVID_USUARIOREGISTRO is passed to the validator, but no rule there reads it.
       Dim Str_Error As String = Validar_Datos_Update_TBL_VIDEO_INTRO(pID_VIDEO_INTRO _
                                     , pCVE_DIVISION _
                                     , pVID_URL_VIDEO _
@@ -237,9 +237,9 @@ Public Class C_TBL_VIDEO_INTRO
          End If
 
          If pID_VIDEO_INTRO <> "T" Then
-            ' IndexOf returns -1 when there is no dot. The test > 0 matches any dot after the
-            ' first character.
-            If pID_VIDEO_INTRO.IndexOf(".", 0) > 0 Then    'validar que no tenga punto decimal
+            ' IndexOf returns -1 when there is no dot. The test >= 0 matches a dot anywhere, the
+            ' first character included.
+            If pID_VIDEO_INTRO.IndexOf(".", 0) >= 0 Then    'validar que no tenga punto decimal
                Str_Error = Str_Error & "El campo: pID_VIDEO_INTRO, no se aceptan valores decimales. <br>"
             End If
          End If
@@ -412,7 +412,8 @@ Public Class C_TBL_VIDEO_INTRO
    End Function
 
    ''' <summary>
-   ''' Applies the lookup's id, division, URL and status rules.
+   ''' Applies the lookup's id, division, URL and status rules, and the user rules of the status
+   ''' update.
    ''' </summary>
    Private Function Validar_Datos_Update_TBL_VIDEO_INTRO(ByVal pID_VIDEO_INTRO As String _
                                     , ByVal pCVE_DIVISION As String _
@@ -494,6 +495,27 @@ Public Class C_TBL_VIDEO_INTRO
          If pVID_URL_VIDEO <> "T" Then
             If pVID_URL_VIDEO.Length > 300 Then
                Str_Error = Str_Error & "El campo: pVID_URL_VIDEO, supera la longitud permitida. Longitud Permitida: 300." & "<br>"
+            End If
+         End If
+
+
+         If pVID_USUARIOREGISTRO <> "T" Then
+            If pVID_USUARIOREGISTRO = "" Or pVID_USUARIOREGISTRO = " " Then 'validar vacio o espacio
+               Str_Error = Str_Error & "El campo: pVID_USUARIOREGISTRO, no acepta valor blanco o espacio. <br>"
+            End If
+         End If
+
+         If pVID_USUARIOREGISTRO <> "T" Then
+            If pVID_USUARIOREGISTRO = "0" Then 'validar no sea CERO
+               Str_Error = Str_Error & "El campo: pVID_USUARIOREGISTRO, no acepta valor CERO (0). <br>"
+            End If
+         End If
+
+
+         'Si DATO se DEFINE LA LONGITUD DEL CAMPO
+         If pVID_USUARIOREGISTRO <> "T" Then
+            If pVID_USUARIOREGISTRO.Length > 30 Then
+               Str_Error = Str_Error & "El campo: pVID_USUARIOREGISTRO, supera la longitud permitida. Longitud Permitida: 30." & "<br>"
             End If
          End If
 
@@ -649,7 +671,7 @@ Public Class C_TBL_VIDEO_INTRO
 
    ''' <summary>
    ''' Fill opens and closes the connection itself, which is why there is no explicit Open. On any
-   ''' exception the code "0" message also carries the connection string and the statement text.
+   ''' exception the code "0" message also carries the statement text.
    ''' </summary>
    Private Function F_TraeDataSetProcedimiento(ByVal strSQL As String _
                                     , ByVal strDataBASE As String _
@@ -669,7 +691,7 @@ Public Class C_TBL_VIDEO_INTRO
 
          Return DS_Datos
       Catch ex As Exception
-         Return FG_Validaciones.CreaDataSetError("0", ex.Message + " Cadena de Conexion: " + strDataBASE + " Sentencia " + strSQL)
+         Return FG_Validaciones.CreaDataSetError("0", ex.Message + " Sentencia " + strSQL)
       End Try
    End Function
 

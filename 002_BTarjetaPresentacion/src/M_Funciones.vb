@@ -32,7 +32,7 @@ Module M_Funciones
          Return DS_Datos
 
       Catch ex As Exception
-         Return FG_Validaciones.CreaDataSetError("0", ex.Message + " Cadena de Conexion: " + strDataBASE + " Sentencia " + strSQL)
+         Return FG_Validaciones.CreaDataSetError("0", ex.Message + " Sentencia " + strSQL)
       End Try
    End Function
 
