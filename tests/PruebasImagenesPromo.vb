@@ -61,15 +61,15 @@ Public Class PruebasImagenesPromo
    End Sub
 
    <Fact>
-   Public Sub CambiarEstatus_TYUsuarioLargoPasanLaValidacionYLosRechazaLaBase()
+   Public Sub CambiarEstatus_TLaRechazaLaBaseYAlActualizarUnUsuarioLargoLoRechazaLaValidacion()
       Dim Id = Imagen.F_SET_INSERT_TBL_IMAGENES_PROMO("IMP", "1", "1", "https://promo/nueve.png", "ADMIN", Cadena)
       Dim Ds_Datos = Imagen.F_SET_UPDATE_STS_TBL_IMAGENES_PROMO(Id, "ADMIN", "T", Cadena)
       Assert.Equal("0", Codigo(Ds_Datos))
       Assert.Contains("invalid input syntax for type numeric: ""T""", Mensaje(Ds_Datos))
-      ' The update does not check the user, so one over 30 characters reaches the column.
+      ' The update checks the user as the status update does.
       Ds_Datos = Imagen.F_SET_UPDATE_TBL_IMAGENES_PROMO(Id, "IMP", "1", "1", "https://promo/diez.png", New String("u"c, 31), "1", Cadena)
       Assert.Equal("0", Codigo(Ds_Datos))
-      Assert.Contains("value too long", Mensaje(Ds_Datos))
+      Assert.Equal("El campo: pIP_USUARIOREGISTRO, supera la longitud permitida. Longitud Permitida: 30.<br>", Mensaje(Ds_Datos))
       Assert.Equal("https://promo/nueve.png", CStr(Buscar(Id).Tables(0).Rows(0)("IP_URL_IMAGEN")))
    End Sub
 

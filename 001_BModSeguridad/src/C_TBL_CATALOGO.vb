@@ -327,6 +327,27 @@ Public Class C_TBL_CATALOGO
                 End If
             End If
 
+            If pUSUREG <> "T" Then
+                If pUSUREG = "" Or pUSUREG = " " Then
+                    strVEstructura += "El campo: pUSUREG, no acepta valor blanco o espacio. <br>"
+                End If
+            End If
+            If pUSUREG <> "T" Then
+                If IsNumeric(pUSUREG) Then
+                    strVEstructura += "El campo: pUSUREG, solo se aceptan valores texto. <br>"
+                End If
+            End If
+            If pUSUREG <> "T" Then
+                If pUSUREG = "0" Then
+                    strVEstructura += "El campo: pUSUREG, no acepta valor CERO (0). <br>"
+                End If
+            End If
+            If pUSUREG <> "T" Then
+                If pUSUREG.Length > 10 Then
+                    strVEstructura += "El campo: pUSUREG, supera la longitud permitida. Longitud Permitida: 10.<br>"
+                End If
+            End If
+
             If pSTATUS <> "T" Then
                 If pSTATUS = "" Or pSTATUS = " " Then
                     strVEstructura += "El campo: pSTATUS, no acepta valor blanco o espacio. <br>"

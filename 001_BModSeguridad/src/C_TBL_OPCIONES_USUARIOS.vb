@@ -457,6 +457,26 @@ Public Class C_TBL_OPCIONES_USUARIOS
                     str_mensaje_error = str_mensaje_error & "El campo: pID_NUMUSR, no se aceptan valores decimales. <br>"
                 End If
             End If
+            If pOPCU_USUARIO <> "T" Then
+                If pOPCU_USUARIO = "" Or pOPCU_USUARIO = " " Then
+                    str_mensaje_error = str_mensaje_error & "El campo: pOPCU_USUARIO, no acepta valor blanco o espacio. <br>"
+                End If
+            End If
+            If pOPCU_USUARIO <> "T" Then
+                If IsNumeric(pOPCU_USUARIO) Then
+                    str_mensaje_error = str_mensaje_error & "El campo: pOPCU_USUARIO, solo se aceptan valores texto. <br>"
+                End If
+            End If
+            If pOPCU_USUARIO <> "T" Then
+                If pOPCU_USUARIO = "0" Then
+                    str_mensaje_error = str_mensaje_error & "El campo: pOPCU_USUARIO, no acepta valor CERO (0). <br>"
+                End If
+            End If
+            If pOPCU_USUARIO <> "T" Then
+                If pOPCU_USUARIO.Length > 25 Then
+                    str_mensaje_error = str_mensaje_error & "El campo: pOPCU_USUARIO, supera la longitud permitida. Longitud Permitida: 25.<br>"
+                End If
+            End If
             If pOPCU_STATUS <> "T" Then
                 If pOPCU_STATUS = "" Or pOPCU_STATUS = " " Then
                     str_mensaje_error = str_mensaje_error & "El campo: pOPCU_STATUS, no acepta valor blanco o espacio. <br>"

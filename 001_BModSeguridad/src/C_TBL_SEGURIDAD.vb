@@ -470,7 +470,7 @@ Public Class C_TBL_SEGURIDAD
 
     ''' <summary>
     ''' Checks the ID, user, names and status with the same rules and messages as the lookup
-    ''' validator; "T" again skips a field.
+    ''' validator, and the registering user as the status update does; "T" again skips a field.
     ''' </summary>
     Private Function Validar_Datos_Update_TBL_SEGURIDAD(ByVal pID_NUMUSR As String, ByVal pSEG_USUARIO As String, ByVal pSEG_NOMBRE As String, ByVal pSEG_APEPATERNO As String, ByVal pSEG_APEMATERNO As String, ByVal pSEG_USUARIOREGISTRO As String, ByVal pSEG_STATUS As String) As String
         Dim Final As String
@@ -581,6 +581,26 @@ Public Class C_TBL_SEGURIDAD
             If pSEG_APEMATERNO <> "T" Then
                 If pSEG_APEMATERNO.Length > 30 Then
                     Final = Final & "El campo: pSEG_APEMATERNO, supera la longitud permitida. Longitud Permitida: 30.<br>"
+                End If
+            End If
+            If pSEG_USUARIOREGISTRO <> "T" Then
+                If pSEG_USUARIOREGISTRO = "" Or pSEG_USUARIOREGISTRO = " " Then
+                    Final = Final & "El campo: pSEG_USUARIOREGISTRO, no acepta valor blanco o espacio. <br>"
+                End If
+            End If
+            If pSEG_USUARIOREGISTRO <> "T" Then
+                If IsNumeric(pSEG_USUARIOREGISTRO) = True Then
+                    Final = Final & "El campo: pSEG_USUARIOREGISTRO, solo se aceptan valores texto. <br>"
+                End If
+            End If
+            If pSEG_USUARIOREGISTRO <> "T" Then
+                If pSEG_USUARIOREGISTRO = "0" Then
+                    Final = Final & "El campo: pSEG_USUARIOREGISTRO, no acepta valor CERO (0). <br>"
+                End If
+            End If
+            If pSEG_USUARIOREGISTRO <> "T" Then
+                If pSEG_USUARIOREGISTRO.Length > 10 Then
+                    Final = Final & "El campo: pSEG_USUARIOREGISTRO, supera la longitud permitida. Longitud Permitida: 10.<br>"
                 End If
             End If
             If pSEG_STATUS <> "T" Then

@@ -777,7 +777,7 @@ Public Class C_TBL_COMPANIAS
 
     ''' <summary>
     ''' Applies the same per-field rules as Validar_Datos_Get_TBL_COMPANIAS, with the same "T" skip,
-    ''' limits and messages.
+    ''' limits and messages, and the registering user's rules of the status update.
     ''' </summary>
     Private Function Validar_Datos_Update_TBL_COMPANIAS(ByVal pID_COMPANIA As String, pCVE_DIVISION As String, pCVE_COMPANIA As String, pCMP_DESCRIP_COMPANIA As String, pCMP_LOGO As String, pCMP_URL_FACEBOOK As String,
                                         pCMP_URL_TWITTER As String, pCMP_URL_SITIO_OFICIAL As String, pCMP_NOMBRE_ADMIN As String, pCMP_AMATERNO_ADMIN As String, pCMP_APATERNO_ADMIN As String, pCMP_CORREO_ADMIN As String,
@@ -990,6 +990,24 @@ Public Class C_TBL_COMPANIAS
                 'Evaluar_longitud
                 If pCMP_CORREO_ADMIN.Length > 50 Then
                     _Err &= "El campo: pCMP_CORREO_ADMIN, supera la longitud permitida. Longitud Permitida: 50.<br>"
+                End If
+            End If
+
+            If pCMP_USUARIOREGISTRO = "T" Then
+                'No Validar este parámetro
+            Else
+
+                If pCMP_USUARIOREGISTRO = "" Or pCMP_USUARIOREGISTRO = " " Then
+                    _Err &= "El campo: pCMP_USUARIOREGISTRO, no acepta valor blanco o espacio. <br>"
+                End If
+
+                If pCMP_USUARIOREGISTRO = "0" Then
+                    _Err &= "El campo: pCMP_USUARIOREGISTRO, no acepta valor CERO (0). <br>"
+                End If
+
+                'Evaluar_longitud
+                If pCMP_USUARIOREGISTRO.Length > 30 Then
+                    _Err &= "El campo: pCMP_USUARIOREGISTRO, supera la longitud permitida. Longitud Permitida: 30.<br>"
                 End If
             End If
 

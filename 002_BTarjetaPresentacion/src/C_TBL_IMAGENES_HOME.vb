@@ -471,6 +471,23 @@ Public Class C_TBL_IMAGENES_HOME
                 End If
             End If
 
+            If pIH_USUARIOREGISTRO <> "T" Then
+                If pIH_USUARIOREGISTRO = "" Or pIH_USUARIOREGISTRO = " " Then
+                    myError = myError + "El campo: pIH_USUARIOREGISTRO, no acepta valor blanco o espacio. <br>"
+                End If
+
+            End If
+            If pIH_USUARIOREGISTRO <> "T" Then
+                If pIH_USUARIOREGISTRO = "0" Then
+                    myError = myError + "El campo: pIH_USUARIOREGISTRO, no acepta valor CERO (0). <br>"
+                End If
+            End If
+            If pIH_USUARIOREGISTRO <> "T" Then
+                If pIH_USUARIOREGISTRO.Length > 30 Then
+                    myError = myError + "El campo: pIH_USUARIOREGISTRO, supera la longitud permitida. Longitud Permitida: 30.<br>"
+                End If
+            End If
+
             If pIH_STATUS <> "T" Then
                 If pIH_STATUS = "" Or pIH_STATUS = " " Then
                     myError = myError + "El campo: pIH_STATUS, no acepta valor blanco o espacio. <br>"

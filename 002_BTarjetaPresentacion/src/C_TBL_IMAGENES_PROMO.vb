@@ -515,9 +515,8 @@ Public Class C_TBL_IMAGENES_PROMO
 
 #Region "UPDATE"
     ''' <summary>
-    ''' Field by field, the same rules as the GET validator. pIP_USUARIOREGISTRO is received but has
-    ''' no checks here, so the 30-character limit applied on insert and status update does not apply
-    ''' on this path.
+    ''' Field by field, the same rules as the GET validator, and for pIP_USUARIOREGISTRO the
+    ''' 30-character limit applied on insert and status update.
     ''' </summary>
     Private Function Validar_Datos_Update_TBL_IMAGENES_PROMO(ByVal pID_IMAGENES_PROMO As String, ByVal pCVE_DIVISION As String, ByVal pCVE_COMPANIA As String, ByVal pIP_TIPO_IMAGEN As String, ByVal pIP_URL_IMAGEN As String, pIP_USUARIOREGISTRO As String, pIP_STATUS As String) As String
         Dim str_mens As String = ""
@@ -645,6 +644,25 @@ Public Class C_TBL_IMAGENES_PROMO
                     str_mens = str_mens &
                       "El campo: pIP_URL_IMAGEN, supera la longitud permitida. " &
                       "Longitud Permitida: 50.<br>"
+                End If
+            End If
+
+            'PARAMETRO: pIP_USUARIOREGISTRO
+            If pIP_USUARIOREGISTRO <> "T" Then
+                If pIP_USUARIOREGISTRO = "" Or pIP_USUARIOREGISTRO = " " Then
+                    str_mens = str_mens & "El campo: pIP_USUARIOREGISTRO, no acepta valor blanco o espacio. <br>"
+                End If
+            End If
+            If pIP_USUARIOREGISTRO <> "T" Then
+                If pIP_USUARIOREGISTRO = "0" Then
+                    str_mens = str_mens & "El campo: pIP_USUARIOREGISTRO, no acepta valor CERO (0). <br>"
+                End If
+            End If
+            If pIP_USUARIOREGISTRO <> "T" Then
+                If pIP_USUARIOREGISTRO.Length > 30 Then
+                    str_mens = str_mens &
+                          "El campo: pIP_USUARIOREGISTRO, supera la longitud permitida. " &
+                          "Longitud Permitida: 30.<br>"
                 End If
             End If
 

@@ -785,6 +785,27 @@ Public Class C_TBL_TARJETA
                 End If
             End If
 
+            If pIP_USUARIOREGISTRO <> "T" Then
+                If pIP_USUARIOREGISTRO = "" Or pIP_USUARIOREGISTRO = " " Then
+                    str_mensajes = str_mensajes + "El campo: " + "pIP_USUARIOREGISTRO" + ", no acepta valor blanco o espacio. <br>"
+                End If
+                If pIP_USUARIOREGISTRO <> "T" Then
+                    If IsNumeric(pIP_USUARIOREGISTRO) = True Then
+                        str_mensajes = str_mensajes + "El campo: " + "pIP_USUARIOREGISTRO" + ", solo se aceptan valores texto. <br>"
+                    End If
+                End If
+                If pIP_USUARIOREGISTRO <> "T" Then
+                    If pIP_USUARIOREGISTRO = "0" Then
+                        str_mensajes = str_mensajes + "El campo: " + "pIP_USUARIOREGISTRO" + ", no acepta valor CERO (0). <br>"
+                    End If
+                End If
+                If pIP_USUARIOREGISTRO <> "T" Then
+                    If pIP_USUARIOREGISTRO.Length > 30 Then
+                        str_mensajes = str_mensajes + "El campo: " + "pIP_USUARIOREGISTRO" + ", supera la longitud permitida. Longitud Permitida: 30.<br>"
+                    End If
+                End If
+            End If
+
             If pIP_STATUS <> "T" Then
                 If pIP_STATUS = "" Or pIP_STATUS = " " Then
                     str_mensajes = str_mensajes + "El campo: " + "pIP_STATUS" + ", no acepta valor blanco o espacio. <br>"

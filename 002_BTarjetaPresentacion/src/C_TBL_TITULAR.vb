@@ -487,7 +487,8 @@ Public Class C_TBL_TITULAR
 
     ''' <summary>
     ''' Applies the same rules and limits as Validar_Datos_Get_TBL_TITULAR to the update fields,
-    ''' including the "T" bypass, the text-only phone and the 50/10/80/5 lengths.
+    ''' including the "T" bypass, the numeric phone and the 50/10/80/5 lengths, and the registering
+    ''' user's rules of the status update.
     ''' </summary>
     Private Function Validar_Datos_Update_TBL_TITULAR(ByVal pID_TITULAR As String, ByVal pCLAVE_TITULAR As String, ByVal pID_TIPO_NOMINA As String, ByVal pTIT_TIPO_NOMINA As String, ByVal pTIT_DEPTO As String, ByVal pTIT_PUESTO As String, ByVal pTIT_NOMBRE As String, ByVal pTIT_APELLIDO_PATERNO As String, ByVal pTIT_APELLIDO_MATERNO As String, ByVal pTIT_TELEFONO As String, ByVal pTIT_MAIL As String, ByVal pTIT_TIPO_ORIGEN As String, ByVal pID_TITULAR_TRANSFERIR As String, ByVal pIP_USUARIOREGISTRO As String, ByVal pIP_STATUS As String) As String
         Dim Respuesta As String = ""
@@ -776,6 +777,29 @@ Public Class C_TBL_TITULAR
             If pID_TITULAR_TRANSFERIR <> "T" Then
                 If pID_TITULAR_TRANSFERIR.IndexOf(".", 0) > 0 Then
                     Respuesta = Respuesta + "El campo: pID_TITULAR_TRANSFERIR, no se aceptan valores decimales. <br>"
+                End If
+            End If
+            If pIP_USUARIOREGISTRO <> "T" Then
+                If pIP_USUARIOREGISTRO = "" Or pIP_USUARIOREGISTRO = " " Then
+                    Respuesta = Respuesta + "El campo: pIP_USUARIOREGISTRO, no acepta valor blanco o espacio. <br>"
+                End If
+            End If
+            If pIP_USUARIOREGISTRO <> "T" Then
+                ' A user value made only of digits, such as "1001", is rejected as non-text.
+                If IsNumeric(pIP_USUARIOREGISTRO) = True Then
+                    Respuesta = Respuesta + "El campo: pIP_USUARIOREGISTRO, solo se aceptan valores texto. <br>"
+                End If
+            End If
+            If pIP_USUARIOREGISTRO <> "T" Then
+                If pIP_USUARIOREGISTRO = "0" Then
+                    Respuesta = Respuesta + "El campo: pIP_USUARIOREGISTRO, no acepta valor CERO (0). <br>"
+                End If
+            End If
+            If pIP_USUARIOREGISTRO <> "T" Then
+                ' The user limit is 30 characters, shorter than the 100 allowed for the same field
+                ' on insert.
+                If pIP_USUARIOREGISTRO.Length > 30 Then
+                    Respuesta = Respuesta + "El campo: pIP_USUARIOREGISTRO, supera la longitud permitida. Longitud Permitida: 30.<br>"
                 End If
             End If
             If pIP_STATUS <> "T" Then
