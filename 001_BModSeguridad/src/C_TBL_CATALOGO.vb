@@ -1,6 +1,6 @@
 Imports System.Data.SqlClient
-Imports FuncionesGenerales10.M_Variables
-Imports FuncionesGenerales10.M_Funciones
+Imports B_ModSeguridad.M_Variables
+Imports B_ModSeguridad.M_Funciones
 
 
 Public Class C_TBL_CATALOGO

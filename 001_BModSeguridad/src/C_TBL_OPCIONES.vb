@@ -1,6 +1,6 @@
 Imports System.Data.SqlClient
-Imports M_Variables.FG_Validaciones
-Imports M_Funciones
+Imports B_ModSeguridad.M_Variables
+Imports B_ModSeguridad.M_Funciones
 
 
 ''' <summary>

@@ -1,5 +1,5 @@
-Imports FuncionesGenerales10.M_Funciones
-Imports FuncionesGenerales10.M_Variables
+Imports B_TarjetaPresentacion.M_Funciones
+Imports B_TarjetaPresentacion.M_Variables
 Imports System.Data
 Imports System.Data.SqlClient
 

@@ -1,6 +1,6 @@
 Imports System.Data.Sql
 Imports System.Data.SqlClient
-Imports FuncionesGenerales
+Imports FuncionesGenerales10
 Public Class C_TBL_CORREOS
 
 #Region "TBL_CORREOS"

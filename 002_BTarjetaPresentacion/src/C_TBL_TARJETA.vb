@@ -1,6 +1,6 @@
 Imports System.Data.SqlClient
-Imports FuncionesGenerales10.M_Funciones.M_Funciones
-Imports FuncionesGenerales10.M_Variables.M_Variables
+Imports B_TarjetaPresentacion.M_Funciones
+Imports B_TarjetaPresentacion.M_Variables
 
 
 
