@@ -31,7 +31,6 @@ Public Class C_TBL_CATALOGO
     '' INSERTAR 
     Public Function F_SET_INSERT_TBL_CATALOGO(pC_DESCRIPCION As String, pUSUREG As String, str_NombreDataBase As String) As String
 
-        Dim dtsDatos As New DataSet
         Dim existeError As String
         Dim tableID As String
         Dim connection As SqlConnection = New SqlConnection

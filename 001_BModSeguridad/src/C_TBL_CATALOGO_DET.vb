@@ -37,7 +37,6 @@ Public Class C_TBL_CATALOGO_DET
     ''' either outcome and callers tell them apart by content.
     ''' </summary>
     Public Function F_SET_INSERT_TBL_CATALOGO_DET(ByVal pID_CATALOGO As String, ByVal pCD_DESCRIPCION As String, ByVal pCD_VALOR As String, ByVal pUSUREG As String, ByVal str_NombreDataBase As String) As String
-        Dim ds_Datos As New DataSet
         Dim str_Resultado As String
         Dim str_IdRetorno As String
         Dim str_RutaConexion As String

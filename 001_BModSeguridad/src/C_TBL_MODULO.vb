@@ -42,7 +42,6 @@ Public Class C_TBL_MODULO
 
     'registro MODULO
     Public Function F_SET_INSERT_TBL_MODULO(ByVal pID_SISTEMA As String, ByVal pMOD_DESCRIPCION As String, ByVal pMOD_RUTA As String, ByVal pID_TIPMOD As String, ByVal pMOD_USUARIOREGISTRO As String, ByVal str_NombreDataBase As String) As String
-        Dim dts_datos As New DataSet
         Dim vResp As String
         Dim vMsg_Ej As String
         Dim vCode As String

@@ -84,7 +84,6 @@ Public Class C_TBL_OPCIONES
         ' The same String carries three outcomes: the new ID_OPCION read from the output
         ' parameter, the validation messages, or an exception message. A caller can tell them
         ' apart only by their content.
-        Dim dtsSalida As New DataSet
         Dim strRetorno As String
 
         'Validaciones 

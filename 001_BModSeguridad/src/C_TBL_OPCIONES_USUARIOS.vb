@@ -38,7 +38,6 @@ Public Class C_TBL_OPCIONES_USUARIOS
                                                        ByVal pID_NUMUSR As String, _
                                                        ByVal pOPCU_USUARIO As String, _
                                                        ByVal str_NombreDataBase As String) As String
-        Dim dtsDatos As New DataSet
         Dim mensaje As String
         mensaje = Validar_Datos_Insert_TBL_OPCIONES_USUARIOS(pID_OPCION, pID_NUMUSR, pOPCU_USUARIO)
         'Sino Hay error de Validacion Traemos datos

@@ -42,7 +42,6 @@ Public Class C_TBL_SEGURIDAD
     End Function
 
     Public Function F_SET_INSERT_TBL_SEGURIDAD(ByVal pSEG_USUARIO As String, ByVal pSEG_NOMBRE As String, ByVal pSEG_APEPATERNO As String, ByVal pSEG_APEMATERNO As String, ByVal pSEG_USUARIOREGISTRO As String, ByVal str_NombreDataBase As String) As String
-        Dim Ds As New DataSet()
         Dim Existe As String
         Dim Validar As String
         Dim cadena As String

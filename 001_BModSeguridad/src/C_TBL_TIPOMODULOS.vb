@@ -37,7 +37,6 @@ Public Class C_TBL_TIPOMODULOS
     ''' Incorrecto"; callers can tell these apart only by content.
     ''' </summary>
     Public Function F_SET_INSERT_TBL_TIPOMODULOS(ByVal pTIPOMOD_DESCRIPCION As String, ByVal pTIPOMOD_USUARIO As String, ByVal str_NombreDataBase As String) As String
-        Dim Ds_DatosSet = New DataSet
         Dim str_Valor_De_Salida As String
 
         Dim sqlConnection1 As New SqlClient.SqlConnection

@@ -9,12 +9,10 @@ Module M_Funciones
     ''' </summary>
     Public Function TraeDataSetSQL(ByVal strSQL As String, ByVal strDataBASE As String) As DataSet
         Dim ds_DataSet = New DataSet
-        Dim cmd As New SqlCommand
         Dim dbcnDataBase As New SqlConnection
         Dim da As New SqlDataAdapter
         Try
             dbcnDataBase = New SqlConnection(strDataBASE)
-            cmd = New SqlCommand(strSQL)
             da = New SqlDataAdapter(strSQL, dbcnDataBase)
             da.Fill(ds_DataSet)
             ds_DataSet = FG_Validaciones.VerificaExistenciaCampoError(ds_DataSet)

@@ -71,7 +71,6 @@ Public Class C_TBL_COMPANIAS
 
         '**************************************************
         'Declaracion de Objetos, Variables
-        Dim Ds_Datos As New DataSet
         Dim Cnx_Variables As New SqlConnection
         Dim Cms_Comando As New SqlCommand
         Dim _Err As String = ""

@@ -25,7 +25,6 @@ Public Class C_TBL_CORREOS
     End Function
 
     Public Function F_SET_INSERT_TBL_CORREOS(ByVal pID_TARJETA As String, ByVal pID_TIPO_PRODUCTO As String, ByVal pCR_NOMBRE As String, ByVal pCR_APEPAT As String, ByVal pCR_TELEFONO As String, ByVal pCR_MAIL As String, ByVal pCR_ASUNTO As String, ByVal pID_MENSAJE As String, ByVal pCR_USUARIO As String, ByVal str_NombreDataBase As String) As String
-        Dim Ds_Datos As New DataSet
         Dim str_Resultado As String
         Dim srt_RepID As String
 
@@ -364,7 +363,6 @@ Public Class C_TBL_CORREOS
     End Function
 
     Public Function F_SET_INSERT_TBL_CORREOS_INMUEBLE(ByVal pID_CORREO As String, ByVal pID_TIPO_INMUEBLE As String, ByVal pCI_ENTIDAD_FEDERATIVA As String, ByVal pCI_USUARIO As String, ByVal str_NombreDataBase As String) As String
-        Dim Ds_Datos As New DataSet
         Dim str_Resultado As String
         Dim srt_RepID As String
 
@@ -618,7 +616,6 @@ Public Class C_TBL_CORREOS
     End Function
 
     Public Function F_SET_INSERT_TBL_CORREOS_VEHICULO(ByVal pID_CORREO As String, ByVal pID_MARCA As String, ByVal pID_MODELO As String, ByVal pCA_USUARIO As String, ByVal str_NombreDataBase As String) As String
-        Dim Ds_Datos As New DataSet
         Dim str_Resultado As String
         Dim srt_RepID As String
 

@@ -129,7 +129,6 @@ Public Class C_TBL_DIVISIONES
         ' This method returns a String rather than a dataset. It holds the new ID on success, and
         ' validation messages or exception text on failure, so callers can tell the outcomes apart
         ' only by content.
-        Dim ds_DatosDevueltos As New DataSet
         Dim str_mensaje As String
         Dim str_ID_Insertado As String
         Dim obj_ConeccionSQL As New SqlConnection

@@ -20,7 +20,6 @@ Public Class C_TBL_IMAGENES_HOME
     End Function
 
     Public Function F_SET_INSERT_TBL_IMAGENES_HOME(ByVal pCVE_DIVISION As String, ByVal pCVE_COMPANIA As String, ByVal pIH_TIPO_IMAGEN As String, ByVal pIH_URL_IMAGEN As String, ByVal pIH_USUARIOREGISTRO As String, ByVal str_NombreDataBase As String) As String
-        Dim ds_Consulta As New DataSet
         Dim str_respuesta As String
         Dim str_validacion As String
         Dim pOU_ID_IMAGENES_HOME As String

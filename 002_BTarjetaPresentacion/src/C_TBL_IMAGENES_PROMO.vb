@@ -51,7 +51,6 @@ Public Class C_TBL_IMAGENES_PROMO
     ''' </summary>
     Public Function F_SET_INSERT_TBL_IMAGENES_PROMO(ByVal pCVE_DIVISION As String, ByVal pCVE_COMPANIA As String, ByVal pIP_TIPO_IMAGEN As String, ByVal pIP_URL_IMAGEN As String, ByVal pIP_USUARIOREGISTRO As String, str_NombreDataBase As String) As String
 
-        Dim objData As DataSet = New DataSet
         Dim str_mensvalida As String = Validar_Datos_Insert_TBL_IMAGENES_PROMO(pCVE_DIVISION, pCVE_COMPANIA, pIP_TIPO_IMAGEN, pIP_URL_IMAGEN, pIP_USUARIOREGISTRO)
 
         Dim sqlConnection As New SqlConnection

@@ -130,7 +130,6 @@ Public Class C_TBL_SUCURSALES
         ' The fields are validated, then the insert procedure is called with typed parameters, and
         ' the new id is returned as text. Every failure, whether validation or execution, also
         ' returns text rather than throwing.
-        Dim ds_Datos As New DataSet
         Dim str_Resultado As String
         Dim str_resp_SP As String
         Dim SQLconx As New SqlClient.SqlConnection
@@ -435,10 +434,9 @@ Public Class C_TBL_SUCURSALES
         ' "<br>", so a single call reports all problems together. An empty return means every
         ' check passed, and callers test for exactly "". A field equal to "T" skips all of its
         ' checks.
-        Dim str_Resultado, str_Comparacion As String
+        Dim str_Resultado As String
 
         str_Resultado = ""
-        str_Comparacion = ""
 
         Try
 
@@ -752,10 +750,9 @@ Public Class C_TBL_SUCURSALES
 
         ' The insert uses the same per-field rules as the search, without id and status. It adds
         ' the registering user, limited to 30 characters, and raises the link limit to 500.
-        Dim str_Resultado, str_Comparacion As String
+        Dim str_Resultado As String
 
         str_Resultado = ""
-        str_Comparacion = ""
 
         Try
 
@@ -1021,10 +1018,9 @@ Public Class C_TBL_SUCURSALES
 
         ' The full update uses the search rules plus the registering user (30 characters). The
         ' link limit is raised to 500.
-        Dim str_Resultado, str_Comparacion As String
+        Dim str_Resultado As String
 
         str_Resultado = ""
-        str_Comparacion = ""
 
         Try
 
@@ -1318,10 +1314,9 @@ Public Class C_TBL_SUCURSALES
 
         ' Only the three values the status update sends are checked: id, registering user and
         ' status.
-        Dim str_Resultado, str_Comparacion As String
+        Dim str_Resultado As String
 
         str_Resultado = ""
-        str_Comparacion = ""
 
         Try
 
@@ -1489,10 +1484,9 @@ Public Class C_TBL_SUCURSALES
 
         ' The keys, link, user and status are checked with the same rules as the full update. The
         ' link may have up to 500 characters.
-        Dim str_Resultado, str_Comparacion As String
+        Dim str_Resultado As String
 
         str_Resultado = ""
-        str_Comparacion = ""
 
         Try
 

@@ -31,7 +31,6 @@ Public Class C_TBL_TARJETA
     End Function
 
     Public Function F_SET_INSERT_TBL_TARJETA(pID_TITULAR As String, pID_SUCURSAL As String, pTAR_MAIL As String, pTAR_CODIGO_TARJETA As String, pTAR_MENSAJE_DEFAULT_SMS As String, pTAR_MENSAJE_DEFAULT_MAIL As String, pTAR_FECHA_ASIGNACION As String, pTAR_FECHA_BAJA As String, pIP_USUARIOREGISTRO As String, str_NombreDataBase As String) As String
-        Dim ds As New DataSet
         Dim str_mensajes As String
         Dim ID_VALOR As String
 

@@ -1071,7 +1071,6 @@ Public Class C_TBL_TITULAR
     ''' command instead of SQL text, so SQL_Texto is not applied.
     ''' </summary>
     Public Function F_SP_SET_INSERT_TBL_TITULAR(ByVal pCLAVE_TITULAR As String, ByVal pID_TIPO_NOMINA As String, ByVal pTIT_TIPO_NOMINA As String, ByVal pTIT_CVL_COMPANIA_NOMINA As String, ByVal pTIT_DEPTO As String, ByVal pTIT_PUESTO As String, ByVal pTIT_NOMBRE As String, ByVal pTIT_APELLIDO_PATERNO As String, ByVal pTIT_APELLIDO_MATERNO As String, ByVal pTIT_TELEFONO As String, ByVal pTIT_MAIL As String, ByVal pTIT_TIPO_ORIGEN As String, ByVal pID_TITULAR_TRANSFERIR As String, ByVal pIP_USUARIOREGISTRO As String, ByVal str_NombreDataBase As String) As String
-        Dim DATASET As New DataSet
         Dim Mensaje_Error As String = Validar_Datos_SP_SET_INSERT_TBL_TITULAR(pCLAVE_TITULAR, pID_TIPO_NOMINA, pTIT_TIPO_NOMINA, pTIT_CVL_COMPANIA_NOMINA, pTIT_DEPTO, pTIT_PUESTO, pTIT_NOMBRE, pTIT_APELLIDO_PATERNO, pTIT_APELLIDO_MATERNO, pTIT_TELEFONO, pTIT_MAIL, pTIT_TIPO_ORIGEN, pID_TITULAR_TRANSFERIR, pIP_USUARIOREGISTRO)
         If Mensaje_Error = "" Then
             Dim Consecutivo As String

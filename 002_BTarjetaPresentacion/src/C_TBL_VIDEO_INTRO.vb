@@ -54,7 +54,6 @@ Public Class C_TBL_VIDEO_INTRO
                                     , ByVal str_NombreDataBase As String _
                                         ) As String
 
-      Dim Ds_Datos As New DataSet
 
       Dim Str_Error As String = Validar_Datos_Insert_TBL_VIDEO_INTRO(pCVE_DIVISION _
                                     , pVID_URL_VIDEO _

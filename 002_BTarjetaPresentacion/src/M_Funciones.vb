@@ -15,14 +15,12 @@ Module M_Funciones
       ' strDataBASE : Cadena de Conexión
 
       Dim DS_Datos As New DataSet
-      Dim CMD_Comando As New SqlClient.SqlCommand
       Dim CN_Conexion As New SqlClient.SqlConnection
       Dim DA_Adaptador As New SqlClient.SqlDataAdapter
 
       Try
 
          CN_Conexion = New SqlClient.SqlConnection(strDataBASE)
-         CMD_Comando = New SqlClient.SqlCommand(strSQL)
 
          DA_Adaptador = New SqlClient.SqlDataAdapter(strSQL, CN_Conexion)
          DA_Adaptador.Fill(DS_Datos)
