@@ -43,8 +43,7 @@ Public Class C_TBL_MODULO
     'registro MODULO
     Public Function F_SET_INSERT_TBL_MODULO(ByVal pID_SISTEMA As String, ByVal pMOD_DESCRIPCION As String, ByVal pMOD_RUTA As String, ByVal pID_TIPMOD As String, ByVal pMOD_USUARIOREGISTRO As String, ByVal str_NombreDataBase As String) As String
         Dim vResp As String
-        Dim vMsg_Ej As String
-        Dim vCode As String
+        Dim vIdModulo As String
         Dim cncTBL As New SqlConnection
         Dim cmdTBL As New SqlCommand
         Dim prmTBL As New SqlParameter
@@ -107,12 +106,11 @@ Public Class C_TBL_MODULO
 
                 ' Convert.ToString turns a DBNull output into "", so an unset output parameter
                 ' yields an empty string.
-                vMsg_Ej = Convert.ToString(cmdTBL.Parameters.Item("@POU_ID_MODULO").Value)
-                vCode = vMsg_Ej
+                vIdModulo = Convert.ToString(cmdTBL.Parameters.Item("@POU_ID_MODULO").Value)
                 ' This single String carries the new ID on success, the validation messages, or an
                 ' exception message. Callers tell them apart by content, e.g. "15" versus text
                 ' ending in "<br>".
-                Return vCode
+                Return vIdModulo
             Catch ex As Exception
                 cncTBL.Close()
                 Return ex.Message

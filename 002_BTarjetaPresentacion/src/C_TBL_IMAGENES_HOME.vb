@@ -20,7 +20,6 @@ Public Class C_TBL_IMAGENES_HOME
     End Function
 
     Public Function F_SET_INSERT_TBL_IMAGENES_HOME(ByVal pCVE_DIVISION As String, ByVal pCVE_COMPANIA As String, ByVal pIH_TIPO_IMAGEN As String, ByVal pIH_URL_IMAGEN As String, ByVal pIH_USUARIOREGISTRO As String, ByVal str_NombreDataBase As String) As String
-        Dim str_respuesta As String
         Dim str_validacion As String
         Dim pOU_ID_IMAGENES_HOME As String
         Dim StoredProcedureConnection As New SqlConnection
@@ -67,9 +66,8 @@ Public Class C_TBL_IMAGENES_HOME
                 sp_Consulta.ExecuteNonQuery()
                 StoredProcedureConnection.Close()
                 pOU_ID_IMAGENES_HOME = Convert.ToString(sp_Consulta.Parameters("@POU_ID_IMAGENES_HOME").Value)
-                str_respuesta = pOU_ID_IMAGENES_HOME
 
-                Return str_respuesta
+                Return pOU_ID_IMAGENES_HOME
             Catch ex As Exception
                 StoredProcedureConnection.Close()
                 str_mensaje = ex.Message

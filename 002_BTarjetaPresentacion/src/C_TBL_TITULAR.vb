@@ -1079,7 +1079,6 @@ Public Class C_TBL_TITULAR
             Dim comandoSql As New SqlClient.SqlCommand
             Dim parametroSql As New SqlClient.SqlParameter
 
-            Dim rdConsecutivo As String
             Try
                 ' Here str_NombreDataBase is used directly as the connection string.
                 cadenaConexion = str_NombreDataBase
@@ -1159,8 +1158,7 @@ Public Class C_TBL_TITULAR
                 ' Convert.ToString turns a decimal such as 1234 into "1234". If the procedure
                 ' leaves the output as DBNull, the result is "", which callers must also treat as
                 ' no ID.
-                rdConsecutivo = Convert.ToString(comandoSql.Parameters.Item("@POU_ID_TITULAR").Value)
-                Consecutivo = rdConsecutivo
+                Consecutivo = Convert.ToString(comandoSql.Parameters.Item("@POU_ID_TITULAR").Value)
                 Return Consecutivo
             Catch ex As Exception
                 conexionSql.Close()
