@@ -44,7 +44,7 @@ Public Class C_TBL_OPCIONES_USUARIOS
         If mensaje = "" Then
             Dim sqlConexion As New SqlClient.SqlConnection
             Try
-                Dim cmdGrabarJabas As New SqlClient.SqlCommand
+                Dim cmdGrabar As New SqlClient.SqlCommand
                 Dim prmParameter As New SqlClient.SqlParameter
                 Dim pstrValorRegreso As String
                 Dim pstrCadena As String
@@ -54,42 +54,42 @@ Public Class C_TBL_OPCIONES_USUARIOS
                 sqlConexion = New SqlClient.SqlConnection(pstrCadena)
 
                 'creamos un commando para comunicarnos con la base
-                cmdGrabarJabas = New SqlClient.SqlCommand("SP_SET_INSERT_TBL_OPCIONES_USUARIOS ", sqlConexion)
+                cmdGrabar = New SqlClient.SqlCommand("SP_SET_INSERT_TBL_OPCIONES_USUARIOS ", sqlConexion)
 
                 'Le decimos que vamos a llamar a un stored procedure
-                cmdGrabarJabas.CommandType = CommandType.StoredProcedure
+                cmdGrabar.CommandType = CommandType.StoredProcedure
 
                 'Creamos los parametros
                 prmParameter = New SqlClient.SqlParameter("@PIN_ID_OPCION", SqlDbType.NVarChar, 100)
                 prmParameter.Direction = ParameterDirection.Input
                 prmParameter.Value = pID_OPCION
-                cmdGrabarJabas.Parameters.Add(prmParameter)
+                cmdGrabar.Parameters.Add(prmParameter)
 
                 prmParameter = New SqlClient.SqlParameter("@PIN_ID_NUMUSR", SqlDbType.NVarChar, 100)
                 prmParameter.Direction = ParameterDirection.Input
                 prmParameter.Value = pID_NUMUSR
-                cmdGrabarJabas.Parameters.Add(prmParameter)
+                cmdGrabar.Parameters.Add(prmParameter)
 
                 prmParameter = New SqlClient.SqlParameter("@PIN_OPCU_USUARIO", SqlDbType.NVarChar, 100)
                 prmParameter.Direction = ParameterDirection.Input
                 prmParameter.Value = pOPCU_USUARIO
-                cmdGrabarJabas.Parameters.Add(prmParameter)
+                cmdGrabar.Parameters.Add(prmParameter)
 
                 prmParameter = New SqlClient.SqlParameter("@POU_ID_OPCIONES_USUARIOS", SqlDbType.NVarChar, 100)
                 prmParameter.Direction = ParameterDirection.Output
-                cmdGrabarJabas.Parameters.Add(prmParameter)
+                cmdGrabar.Parameters.Add(prmParameter)
 
                 'abrirmos la conexión
                 sqlConexion.Open()
 
                 'ejecutamos la "consulta"
-                cmdGrabarJabas.ExecuteNonQuery()
+                cmdGrabar.ExecuteNonQuery()
 
                 'cerramos la conexión
                 sqlConexion.Close()
 
                 'mensaje de regreso 
-                pstrValorRegreso = Convert.ToString(cmdGrabarJabas.Parameters("@POU_ID_OPCIONES_USUARIOS").Value)
+                pstrValorRegreso = Convert.ToString(cmdGrabar.Parameters("@POU_ID_OPCIONES_USUARIOS").Value)
 
                 Return pstrValorRegreso
 

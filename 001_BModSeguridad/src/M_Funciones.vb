@@ -23,7 +23,7 @@ Module M_Funciones
     End Function
 
     Public Function EjecutaQuerySQL(ByVal strSQL As String, ByVal strDataBASE As String) As DataSet
-        Dim str_Valor_De_Salida As Decimal = Nothing
+        Dim dec_Valor_De_Salida As Decimal = Nothing
         Dim dbcnDataBase As New SqlConnection
         Dim dbcmd As New SqlCommand
         Dim ds_DataSet = New DataSet
@@ -33,9 +33,9 @@ Module M_Funciones
             dbcmd = New SqlCommand(strSQL, dbcnDataBase)
             ' ExecuteScalar reads the first column of the first row. No rows yields 0, while a
             ' NULL or non-numeric value throws and becomes a code "0" dataset.
-            str_Valor_De_Salida = Convert.ToDecimal(dbcmd.ExecuteScalar())
+            dec_Valor_De_Salida = Convert.ToDecimal(dbcmd.ExecuteScalar())
             dbcnDataBase.Close()
-            ds_DataSet = FG_Validaciones.CreaDataSetError("1", str_Valor_De_Salida.ToString)
+            ds_DataSet = FG_Validaciones.CreaDataSetError("1", dec_Valor_De_Salida.ToString)
             Return ds_DataSet
         Catch exp As Exception
             dbcnDataBase.Close()

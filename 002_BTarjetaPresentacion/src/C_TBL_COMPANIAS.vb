@@ -71,7 +71,7 @@ Public Class C_TBL_COMPANIAS
 
         '**************************************************
         'Declaracion de Objetos, Variables
-        Dim Cnx_Variables As New SqlConnection
+        Dim Cnx_Conexion As New SqlConnection
         Dim Cms_Comando As New SqlCommand
         Dim _Err As String = ""
         Dim Elem_SQLParametro As New SqlParameter
@@ -86,8 +86,8 @@ Public Class C_TBL_COMPANIAS
             Try
 
                 'Conexion Directa a la Base de Datos
-                Cnx_Variables = New SqlConnection(str_NombreDataBase)
-                Cms_Comando = New SqlCommand("SP_SET_INSERT_TBL_COMPANIAS ", Cnx_Variables)
+                Cnx_Conexion = New SqlConnection(str_NombreDataBase)
+                Cms_Comando = New SqlCommand("SP_SET_INSERT_TBL_COMPANIAS ", Cnx_Conexion)
                 ' In a stored-procedure command the parameters bind by name, so the order in which
                 ' they are added does not matter here. The positional calls in the other methods
                 ' depend on order.
@@ -168,19 +168,19 @@ Public Class C_TBL_COMPANIAS
 
                 ' The connection is opened just before execution and closed right after it, or in
                 ' the Catch on failure, so it is held only for this call.
-                Cnx_Variables.Open()
+                Cnx_Conexion.Open()
                 Cms_Comando.ExecuteNonQuery()
-                Cnx_Variables.Close()
+                Cnx_Conexion.Close()
 
                 ' The output value can be read only after ExecuteNonQuery has completed. If the
                 ' procedure leaves it unset, the value is DBNull and Convert.ToString returns "".
                 ' The caller then gets an empty string rather than an id or a message.
-                Dim str_IdCatalogo As String = Convert.ToString(Cms_Comando.Parameters("@POU_ID_COMPANIA").Value)
+                Dim str_IdCompania As String = Convert.ToString(Cms_Comando.Parameters("@POU_ID_COMPANIA").Value)
 
-                Return str_IdCatalogo
+                Return str_IdCompania
 
             Catch ex As Exception
-                Cnx_Variables.Close()
+                Cnx_Conexion.Close()
 
                 str_mensaje = ex.Message
                 Return str_mensaje

@@ -26,21 +26,21 @@ Public Class C_TBL_CORREOS
 
     Public Function F_SET_INSERT_TBL_CORREOS(ByVal pID_TARJETA As String, ByVal pID_TIPO_PRODUCTO As String, ByVal pCR_NOMBRE As String, ByVal pCR_APEPAT As String, ByVal pCR_TELEFONO As String, ByVal pCR_MAIL As String, ByVal pCR_ASUNTO As String, ByVal pID_MENSAJE As String, ByVal pCR_USUARIO As String, ByVal str_NombreDataBase As String) As String
         Dim str_Resultado As String
-        Dim srt_RepID As String
+        Dim str_IdInsertado As String
 
-        Dim cnx_cadeconexion As New SqlClient.SqlConnection
+        Dim cnx_conexion As New SqlClient.SqlConnection
         Dim cmm_comando As New SqlClient.SqlCommand
         Dim prm_parametros As New SqlClient.SqlParameter
         str_Resultado = ""
-        srt_RepID = ""
+        str_IdInsertado = ""
         str_Resultado = Validar_Datos_Insert_TBL_CORREOS(pID_TARJETA, pID_TIPO_PRODUCTO, pCR_NOMBRE, pCR_APEPAT, pCR_TELEFONO, pCR_MAIL, pCR_ASUNTO, pID_MENSAJE, pCR_USUARIO)
 
         If str_Resultado = "" Then
             Try
                 'Abre la conexion
-                cnx_cadeconexion = New SqlConnection(str_NombreDataBase)
+                cnx_conexion = New SqlConnection(str_NombreDataBase)
                 'Le indicamos cual va a ser el SP que va a utilizar
-                cmm_comando = New SqlCommand("SP_SET_INSERT_TBL_CORREOS ", cnx_cadeconexion)
+                cmm_comando = New SqlCommand("SP_SET_INSERT_TBL_CORREOS ", cnx_conexion)
                 'Le indicamos que es un procedimiento almacenado
                 cmm_comando.CommandType = CommandType.StoredProcedure
 
@@ -94,15 +94,15 @@ Public Class C_TBL_CORREOS
                 prm_parametros.Direction = ParameterDirection.Output
                 cmm_comando.Parameters.Add(prm_parametros)
 
-                cnx_cadeconexion.Open()
+                cnx_conexion.Open()
                 cmm_comando.ExecuteNonQuery()
-                cnx_cadeconexion.Close()
-                srt_RepID = Convert.ToString(cmm_comando.Parameters("@POU_ID_CORREO").Value)
+                cnx_conexion.Close()
+                str_IdInsertado = Convert.ToString(cmm_comando.Parameters("@POU_ID_CORREO").Value)
 
-                Return srt_RepID
+                Return str_IdInsertado
 
             Catch ex As Exception
-                cnx_cadeconexion.Close()
+                cnx_conexion.Close()
                 str_mensaje = ex.Message
                 Return str_mensaje
             End Try
@@ -364,21 +364,21 @@ Public Class C_TBL_CORREOS
 
     Public Function F_SET_INSERT_TBL_CORREOS_INMUEBLE(ByVal pID_CORREO As String, ByVal pID_TIPO_INMUEBLE As String, ByVal pCI_ENTIDAD_FEDERATIVA As String, ByVal pCI_USUARIO As String, ByVal str_NombreDataBase As String) As String
         Dim str_Resultado As String
-        Dim srt_RepID As String
+        Dim str_IdInsertado As String
 
-        Dim cnx_cadeconexion As New SqlClient.SqlConnection
+        Dim cnx_conexion As New SqlClient.SqlConnection
         Dim cmm_comando As New SqlClient.SqlCommand
         Dim prm_parametros As New SqlClient.SqlParameter
         str_Resultado = ""
-        srt_RepID = ""
+        str_IdInsertado = ""
         str_Resultado = Validar_Datos_Insert_TBL_CORREOS_INMUEBLE(pID_CORREO, pID_TIPO_INMUEBLE, pCI_ENTIDAD_FEDERATIVA, pCI_USUARIO)
 
         If str_Resultado = "" Then
             Try
                 'Abre la conexion
-                cnx_cadeconexion = New SqlConnection(str_NombreDataBase)
+                cnx_conexion = New SqlConnection(str_NombreDataBase)
                 'Le indicamos cual va a ser el SP que va a utilizar
-                cmm_comando = New SqlCommand("SP_SET_INSERT_TBL_CORREOS_INMUEBLE ", cnx_cadeconexion)
+                cmm_comando = New SqlCommand("SP_SET_INSERT_TBL_CORREOS_INMUEBLE ", cnx_conexion)
                 'Le indicamos que es un procedimiento almacenado
                 cmm_comando.CommandType = CommandType.StoredProcedure
 
@@ -407,15 +407,15 @@ Public Class C_TBL_CORREOS
                 prm_parametros.Direction = ParameterDirection.Output
                 cmm_comando.Parameters.Add(prm_parametros)
 
-                cnx_cadeconexion.Open()
+                cnx_conexion.Open()
                 cmm_comando.ExecuteNonQuery()
-                cnx_cadeconexion.Close()
-                srt_RepID = Convert.ToString(cmm_comando.Parameters("@POU_ID_CORREO_INMUEBLE").Value)
+                cnx_conexion.Close()
+                str_IdInsertado = Convert.ToString(cmm_comando.Parameters("@POU_ID_CORREO_INMUEBLE").Value)
 
-                Return srt_RepID
+                Return str_IdInsertado
 
             Catch ex As Exception
-                cnx_cadeconexion.Close()
+                cnx_conexion.Close()
                 str_mensaje = ex.Message
                 Return str_mensaje
             End Try
@@ -617,21 +617,21 @@ Public Class C_TBL_CORREOS
 
     Public Function F_SET_INSERT_TBL_CORREOS_VEHICULO(ByVal pID_CORREO As String, ByVal pID_MARCA As String, ByVal pID_MODELO As String, ByVal pCA_USUARIO As String, ByVal str_NombreDataBase As String) As String
         Dim str_Resultado As String
-        Dim srt_RepID As String
+        Dim str_IdInsertado As String
 
-        Dim cnx_cadeconexion As New SqlClient.SqlConnection
+        Dim cnx_conexion As New SqlClient.SqlConnection
         Dim cmm_comando As New SqlClient.SqlCommand
         Dim prm_parametros As New SqlClient.SqlParameter
         str_Resultado = ""
-        srt_RepID = ""
+        str_IdInsertado = ""
         str_Resultado = Validar_Datos_Insert_TBL_CORREOS_VEHICULO(pID_CORREO, pID_MARCA, pID_MODELO, pCA_USUARIO)
 
         If str_Resultado = "" Then
             Try
                 'Abre la conexion
-                cnx_cadeconexion = New SqlConnection(str_NombreDataBase)
+                cnx_conexion = New SqlConnection(str_NombreDataBase)
                 'Le indicamos cual va a ser el SP que va a utilizar
-                cmm_comando = New SqlCommand("SP_SET_INSERT_TBL_CORREOS_VEHICULO ", cnx_cadeconexion)
+                cmm_comando = New SqlCommand("SP_SET_INSERT_TBL_CORREOS_VEHICULO ", cnx_conexion)
                 'Le indicamos que es un procedimiento almacenado
                 cmm_comando.CommandType = CommandType.StoredProcedure
 
@@ -660,15 +660,15 @@ Public Class C_TBL_CORREOS
                 prm_parametros.Direction = ParameterDirection.Output
                 cmm_comando.Parameters.Add(prm_parametros)
 
-                cnx_cadeconexion.Open()
+                cnx_conexion.Open()
                 cmm_comando.ExecuteNonQuery()
-                cnx_cadeconexion.Close()
-                srt_RepID = Convert.ToString(cmm_comando.Parameters("@POU_ID_CORREO_AUTO").Value)
+                cnx_conexion.Close()
+                str_IdInsertado = Convert.ToString(cmm_comando.Parameters("@POU_ID_CORREO_AUTO").Value)
 
-                Return srt_RepID
+                Return str_IdInsertado
 
             Catch ex As Exception
-                cnx_cadeconexion.Close()
+                cnx_conexion.Close()
                 str_mensaje = ex.Message
                 Return str_mensaje
             End Try

@@ -703,7 +703,7 @@ Public Class C_TBL_VIDEO_INTRO
                                     , ByVal strDataBASE As String _
                                     , ByVal ParamArray pValores() As String _
                                        ) As DataSet
-      Dim Nou_IdAfectados As Decimal = 0
+      Dim Num_IdAfectados As Decimal = 0
       Dim DS_Retorno As New DataSet
       Try
          Using Cn_ConexionSql As New SqlConnection(strDataBASE)
@@ -711,13 +711,13 @@ Public Class C_TBL_VIDEO_INTRO
             ' connection.
             Cn_ConexionSql.Open()
             Using Cmd_ComandoSql As SqlCommand = F_CreaComandoProcedimiento(strSQL, Cn_ConexionSql, pValores)
-               Nou_IdAfectados = Convert.ToDecimal(Cmd_ComandoSql.ExecuteScalar)
+               Num_IdAfectados = Convert.ToDecimal(Cmd_ComandoSql.ExecuteScalar)
             End Using
          End Using
 
          ' The Using blocks have already closed the connection; only the captured value is passed
          ' on.
-         DS_Retorno = FG_Validaciones.CreaDataSetError("1", Nou_IdAfectados.ToString)
+         DS_Retorno = FG_Validaciones.CreaDataSetError("1", Num_IdAfectados.ToString)
       Catch ex As Exception
          DS_Retorno = FG_Validaciones.CreaDataSetError("0", ex.Message)
       End Try

@@ -41,7 +41,7 @@ Module M_Funciones
       'Retorno: Un DataSet
       '        1-.- El Resultado de la Ejecución de SQL
       '        0-.- Mensaje de Error
-      Dim Nou_IdAfectados As Decimal = 0
+      Dim Num_IdAfectados As Decimal = 0
       Dim Cn_ConexionSql As New SqlClient.SqlConnection
       Dim Cmd_ComandoSql As New SqlClient.SqlCommand
 
@@ -54,11 +54,11 @@ Module M_Funciones
          Cmd_ComandoSql = New SqlClient.SqlCommand(strSQL, Cn_ConexionSql)
          ' Takes the first column of the first row. No rows gives 0, and a DBNull value throws
          ' into the catch.
-         Nou_IdAfectados = Convert.ToDecimal(Cmd_ComandoSql.ExecuteScalar)
+         Num_IdAfectados = Convert.ToDecimal(Cmd_ComandoSql.ExecuteScalar)
 
          Cn_ConexionSql.Close()
 
-         DS_Retorno = FG_Validaciones.CreaDataSetError("1", Nou_IdAfectados.ToString)
+         DS_Retorno = FG_Validaciones.CreaDataSetError("1", Num_IdAfectados.ToString)
       Catch ex As Exception
 
          ' Close is allowed on a connection that never opened, so this also runs when Open failed.
