@@ -217,7 +217,7 @@ Public Class C_TBL_CATALOGO
 
             Return strVEstructura
         Catch ex As Exception
-            strVEstructura = ex.Message.ToString
+            strVEstructura = ex.Message
             Return strVEstructura
         End Try
     End Function
@@ -270,7 +270,7 @@ Public Class C_TBL_CATALOGO
 
             Return strVEstructura
         Catch ex As Exception
-            strVEstructura = ex.Message.ToString
+            strVEstructura = ex.Message
             Return strVEstructura
         End Try
     End Function
@@ -375,7 +375,7 @@ Public Class C_TBL_CATALOGO
 
             Return strVEstructura
         Catch ex As Exception
-            strVEstructura = ex.Message.ToString
+            strVEstructura = ex.Message
             Return strVEstructura
         End Try
     End Function
@@ -458,7 +458,7 @@ Public Class C_TBL_CATALOGO
             End If
             Return strVEstructura
         Catch ex As Exception
-            strVEstructura = ex.Message.ToString
+            strVEstructura = ex.Message
             Return strVEstructura
         End Try
     End Function

@@ -278,7 +278,7 @@ Public Class C_TBL_CATALOGO_DET
             ' A Nothing field gets past the comparisons but throws on IndexOf or Length. The
             ' exception text then replaces every message gathered so far. The result is still
             ' non-empty, so the caller stops.
-            str_Resultado = ex.Message.ToString
+            str_Resultado = ex.Message
             Return str_Resultado
         End Try
     End Function
@@ -378,7 +378,7 @@ Public Class C_TBL_CATALOGO_DET
             End If
             Return str_Resultado
         Catch ex As Exception
-            str_Resultado = ex.Message.ToString
+            str_Resultado = ex.Message
             Return str_Resultado
         End Try
     End Function
@@ -526,7 +526,7 @@ Public Class C_TBL_CATALOGO_DET
             End If
             Return str_Resultado
         Catch ex As Exception
-            str_Resultado = ex.Message.ToString
+            str_Resultado = ex.Message
             Return str_Resultado
         End Try
     End Function
@@ -609,7 +609,7 @@ Public Class C_TBL_CATALOGO_DET
             End If
             Return str_Resultado
         Catch ex As Exception
-            str_Resultado = ex.Message.ToString
+            str_Resultado = ex.Message
             Return str_Resultado
         End Try
     End Function

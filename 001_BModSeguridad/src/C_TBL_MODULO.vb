@@ -309,7 +309,7 @@ Public Class C_TBL_MODULO
         Catch ex As Exception
             ' Any exception, e.g. IndexOf on a Nothing argument, replaces the messages collected
             ' so far with the exception text alone.
-            vMsnError = ex.Message.ToString
+            vMsnError = ex.Message
             Return vMsnError
         End Try
     End Function
@@ -420,7 +420,7 @@ Public Class C_TBL_MODULO
             End If
             Return vMsnError
         Catch ex As Exception
-            vMsnError = ex.Message.ToString
+            vMsnError = ex.Message
             Return vMsnError
         End Try
     End Function
@@ -580,7 +580,7 @@ Public Class C_TBL_MODULO
             End If
             Return vMsnError
         Catch ex As Exception
-            vMsnError = ex.Message.ToString
+            vMsnError = ex.Message
             Return vMsnError
         End Try
     End Function
@@ -669,7 +669,7 @@ Public Class C_TBL_MODULO
             End If
             Return vMsnError
         Catch ex As Exception
-            vMsnError = ex.Message.ToString
+            vMsnError = ex.Message
             Return vMsnError
         End Try
     End Function

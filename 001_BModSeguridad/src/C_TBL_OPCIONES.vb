@@ -56,7 +56,7 @@ Public Class C_TBL_OPCIONES
 
             Catch ex As Exception
                 str_Mensaje = ex.Message
-                Return FG_Validaciones.CreaDataSetError("0", (str_Mensaje))
+                Return FG_Validaciones.CreaDataSetError("0", str_Mensaje)
             End Try
         Else
             ' The validation messages go out unchanged, with their "<br>" separators.
@@ -168,10 +168,10 @@ Public Class C_TBL_OPCIONES
             Catch ex As Exception
                 cnxConexion.Close()
                 str_Mensaje = ex.Message
-                Return (str_Mensaje)
+                Return str_Mensaje
             End Try
         Else
-            Return (strRetorno)
+            Return strRetorno
         End If
 
     End Function
@@ -215,7 +215,7 @@ Public Class C_TBL_OPCIONES
 
             Catch ex As Exception
                 str_Mensaje = ex.Message
-                Return FG_Validaciones.CreaDataSetError("0", (str_Mensaje))
+                Return FG_Validaciones.CreaDataSetError("0", str_Mensaje)
             End Try
         Else
             Return FG_Validaciones.CreaDataSetError("0", strRetorno)
@@ -254,7 +254,7 @@ Public Class C_TBL_OPCIONES
 
             Catch ex As Exception
                 str_Mensaje = ex.Message
-                Return FG_Validaciones.CreaDataSetError("0", (str_Mensaje))
+                Return FG_Validaciones.CreaDataSetError("0", str_Mensaje)
             End Try
         Else
             Return FG_Validaciones.CreaDataSetError("0", strRetorno)
@@ -445,7 +445,7 @@ Public Class C_TBL_OPCIONES
             ' In VB a Nothing string compares equal to "", so it first collects the blank message
             ' and then throws at IndexOf. This catch replaces all the messages gathered so far
             ' with the exception text.
-            strRetorno = ex.Message.ToString
+            strRetorno = ex.Message
             Return strRetorno
         End Try
     End Function
@@ -590,7 +590,7 @@ Public Class C_TBL_OPCIONES
 
             Return strRetorno
         Catch ex As Exception
-            strRetorno = ex.Message.ToString
+            strRetorno = ex.Message
             Return strRetorno
         End Try
     End Function
@@ -794,7 +794,7 @@ Public Class C_TBL_OPCIONES
 
             Return strRetorno
         Catch ex As Exception
-            strRetorno = ex.Message.ToString
+            strRetorno = ex.Message
             Return strRetorno
         End Try
     End Function
@@ -916,7 +916,7 @@ Public Class C_TBL_OPCIONES
         Catch ex As Exception
             ' Any exception gives back only its message, which F_SET_UPDATE_STS_TBL_OPCIONES
             ' treats as a failed validation.
-            strRetorno = ex.Message.ToString
+            strRetorno = ex.Message
             Return strRetorno
         End Try
     End Function

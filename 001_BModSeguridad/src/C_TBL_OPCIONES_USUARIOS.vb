@@ -281,7 +281,7 @@ Public Class C_TBL_OPCIONES_USUARIOS
 
             Return str_mensaje_error
         Catch ex As Exception
-            str_mensaje_error = ex.Message.ToString
+            str_mensaje_error = ex.Message
             Return str_mensaje_error
         End Try
     End Function
@@ -366,7 +366,7 @@ Public Class C_TBL_OPCIONES_USUARIOS
             End If
             Return str_mensaje_error
         Catch ex As Exception
-            str_mensaje_error = ex.Message.ToString
+            str_mensaje_error = ex.Message
             Return str_mensaje_error
         End Try
     End Function
@@ -504,7 +504,7 @@ Public Class C_TBL_OPCIONES_USUARIOS
 
             Return str_mensaje_error
         Catch ex As Exception
-            str_mensaje_error = ex.Message.ToString
+            str_mensaje_error = ex.Message
             Return str_mensaje_error
         End Try
     End Function
@@ -590,7 +590,7 @@ Public Class C_TBL_OPCIONES_USUARIOS
 
             Return str_mensaje_error
         Catch ex As Exception
-            str_mensaje_error = ex.Message.ToString
+            str_mensaje_error = ex.Message
             Return str_mensaje_error
         End Try
     End Function
@@ -702,7 +702,7 @@ Public Class C_TBL_OPCIONES_USUARIOS
 
             Return str_mensaje_error
         Catch ex As Exception
-            str_mensaje_error = ex.Message.ToString
+            str_mensaje_error = ex.Message
             Return str_mensaje_error
         End Try
     End Function

@@ -339,7 +339,7 @@ Public Class C_TBL_SEGURIDAD
             ' then throws at .IndexOf or .Length. This line replaces any messages gathered so far
             ' with the exception text, and that text still blocks the call because it is not
             ' empty.
-            Final = ex.Message.ToString()
+            Final = ex.Message
             Return Final
         End Try
     End Function
@@ -461,7 +461,7 @@ Public Class C_TBL_SEGURIDAD
             End If
             Return Final
         Catch ex As Exception
-            Final = ex.Message.ToString()
+            Final = ex.Message
             Return Final
         End Try
     End Function
@@ -630,7 +630,7 @@ Public Class C_TBL_SEGURIDAD
 
             Return Final
         Catch ex As Exception
-            Final = ex.Message.ToString()
+            Final = ex.Message
             Return Final
         End Try
     End Function
@@ -719,7 +719,7 @@ Public Class C_TBL_SEGURIDAD
 
             Return Final
         Catch ex As Exception
-            Final = ex.Message.ToString()
+            Final = ex.Message
             Return Final
         End Try
     End Function

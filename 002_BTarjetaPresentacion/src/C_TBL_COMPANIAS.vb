@@ -542,7 +542,7 @@ Public Class C_TBL_COMPANIAS
             Return _Err
 
         Catch ex As Exception
-            _Err = ex.Message.ToString
+            _Err = ex.Message
             Return _Err
         End Try
 
@@ -768,7 +768,7 @@ Public Class C_TBL_COMPANIAS
             Return _Err
 
         Catch ex As Exception
-            _Err = ex.Message.ToString
+            _Err = ex.Message
             Return _Err
         End Try
 
@@ -1033,7 +1033,7 @@ Public Class C_TBL_COMPANIAS
             Return _Err
 
         Catch ex As Exception
-            _Err = ex.Message.ToString
+            _Err = ex.Message
             Return _Err
         End Try
 
@@ -1118,7 +1118,7 @@ Public Class C_TBL_COMPANIAS
             ' alone, so the caller sees only that one message. A Nothing argument ends up here. VB
             ' compares Nothing equal to "", so the blank message is added first, and then a member
             ' call on the field, such as .IndexOf or .Length, throws.
-            _Err = ex.Message.ToString
+            _Err = ex.Message
             Return _Err
         End Try
 

@@ -201,7 +201,7 @@ Public Class C_TBL_CORREOS
             If pCR_STATUS <> "T" Then If pCR_STATUS.IndexOf(".", 0) > 0 Then str_Resultado += "El campo: pCR_STATUS, no se aceptan valores decimales. <br>"
             Return str_Resultado
         Catch ex As Exception
-            str_Resultado = ex.Message.ToString
+            str_Resultado = ex.Message
             Return str_Resultado
         End Try
     End Function
@@ -251,7 +251,7 @@ Public Class C_TBL_CORREOS
 
             Return str_Resultado
         Catch ex As Exception
-            str_Resultado = ex.Message.ToString
+            str_Resultado = ex.Message
             Return str_Resultado
         End Try
     End Function
@@ -310,7 +310,7 @@ Public Class C_TBL_CORREOS
             If pCR_STATUS <> "T" Then If pCR_STATUS.IndexOf(".", 0) > 0 Then str_Resultado += "El campo: pCR_STATUS, no se aceptan valores decimales. <br>"
             Return str_Resultado
         Catch ex As Exception
-            str_Resultado = ex.Message.ToString
+            str_Resultado = ex.Message
             Return str_Resultado
         End Try
     End Function
@@ -335,7 +335,7 @@ Public Class C_TBL_CORREOS
             If pCR_STATUS <> "T" Then If pCR_STATUS.IndexOf(".", 0) > 0 Then str_Resultado += "El campo: pCR_STATUS, no se aceptan valores decimales. <br>"
             Return str_Resultado
         Catch ex As Exception
-            str_Resultado = ex.Message.ToString
+            str_Resultado = ex.Message
             Return str_Resultado
         End Try
     End Function
@@ -494,7 +494,7 @@ Public Class C_TBL_CORREOS
             If pCI_SATUS <> "T" Then If pCI_SATUS.IndexOf(".", 0) > 0 Then str_Resultado += "El campo: pCI_SATUS, no se aceptan valores decimales. <br>"
             Return str_Resultado
         Catch ex As Exception
-            str_Resultado = ex.Message.ToString
+            str_Resultado = ex.Message
             Return str_Resultado
         End Try
     End Function
@@ -524,7 +524,7 @@ Public Class C_TBL_CORREOS
 
             Return str_Resultado
         Catch ex As Exception
-            str_Resultado = ex.Message.ToString
+            str_Resultado = ex.Message
             Return str_Resultado
         End Try
     End Function
@@ -563,7 +563,7 @@ Public Class C_TBL_CORREOS
             If pCI_SATUS <> "T" Then If pCI_SATUS.IndexOf(".", 0) > 0 Then str_Resultado += "El campo: pCI_SATUS, no se aceptan valores decimales. <br>"
             Return str_Resultado
         Catch ex As Exception
-            str_Resultado = ex.Message.ToString
+            str_Resultado = ex.Message
             Return str_Resultado
         End Try
     End Function
@@ -588,7 +588,7 @@ Public Class C_TBL_CORREOS
             If pCI_SATUS <> "T" Then If pCI_SATUS.IndexOf(".", 0) > 0 Then str_Resultado += "El campo: pCI_SATUS, no se aceptan valores decimales. <br>"
             Return str_Resultado
         Catch ex As Exception
-            str_Resultado = ex.Message.ToString
+            str_Resultado = ex.Message
             Return str_Resultado
         End Try
     End Function
@@ -748,7 +748,7 @@ Public Class C_TBL_CORREOS
             If pCA_STATUS <> "T" Then If pCA_STATUS.IndexOf(".", 0) > 0 Then str_Resultado += "El campo: pCA_STATUS, no se aceptan valores decimales. <br>"
             Return str_Resultado
         Catch ex As Exception
-            str_Resultado = ex.Message.ToString
+            str_Resultado = ex.Message
             Return str_Resultado
         End Try
     End Function
@@ -779,7 +779,7 @@ Public Class C_TBL_CORREOS
 
             Return str_Resultado
         Catch ex As Exception
-            str_Resultado = ex.Message.ToString
+            str_Resultado = ex.Message
             Return str_Resultado
         End Try
     End Function
@@ -819,7 +819,7 @@ Public Class C_TBL_CORREOS
             If pCA_STATUS <> "T" Then If pCA_STATUS.IndexOf(".", 0) > 0 Then str_Resultado += "El campo: pCA_STATUS, no se aceptan valores decimales. <br>"
             Return str_Resultado
         Catch ex As Exception
-            str_Resultado = ex.Message.ToString
+            str_Resultado = ex.Message
             Return str_Resultado
         End Try
     End Function
@@ -844,7 +844,7 @@ Public Class C_TBL_CORREOS
             If pCA_STATUS <> "T" Then If pCA_STATUS.IndexOf(".", 0) > 0 Then str_Resultado += "El campo: pCA_STATUS, no se aceptan valores decimales. <br>"
             Return str_Resultado
         Catch ex As Exception
-            str_Resultado = ex.Message.ToString
+            str_Resultado = ex.Message
             Return str_Resultado
         End Try
     End Function

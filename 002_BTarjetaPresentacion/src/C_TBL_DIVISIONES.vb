@@ -115,7 +115,7 @@ Public Class C_TBL_DIVISIONES
             Return str_mensaje
 
         Catch ex As Exception
-            str_mensaje = ex.Message.ToString
+            str_mensaje = ex.Message
             Return str_mensaje
         End Try
 
@@ -257,7 +257,7 @@ Public Class C_TBL_DIVISIONES
             Return str_mensaje
 
         Catch ex As Exception
-            str_mensaje = ex.Message.ToString
+            str_mensaje = ex.Message
             Return str_mensaje
         End Try
 
@@ -393,7 +393,7 @@ Public Class C_TBL_DIVISIONES
             Return str_mensaje
 
         Catch ex As Exception
-            str_mensaje = ex.Message.ToString
+            str_mensaje = ex.Message
             Return str_mensaje
         End Try
 
@@ -496,7 +496,7 @@ Public Class C_TBL_DIVISIONES
             Return str_mensaje
 
         Catch ex As Exception
-            str_mensaje = ex.Message.ToString
+            str_mensaje = ex.Message
             Return str_mensaje
         End Try
 

@@ -100,7 +100,7 @@ Public Class C_TBL_FICHAHISTORICA
             Return str_mensaje
 
         Catch ex As Exception
-            str_mensaje = ex.Message.ToString
+            str_mensaje = ex.Message
             Return str_mensaje
         End Try
 

@@ -148,7 +148,7 @@ Public Class C_TBL_FICHAHISTORICADET
         Catch ex As Exception
             ' A Nothing argument reaches .Length and throws here. Its message replaces every
             ' message collected so far, and the caller still treats the result as a failure.
-            lo_Validaciones = ex.Message.ToString
+            lo_Validaciones = ex.Message
             Validar_Datos_SP_GET_TBL_FICHAHISTORICADET = lo_Validaciones
 
         End Try

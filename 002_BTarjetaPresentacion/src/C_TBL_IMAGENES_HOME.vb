@@ -248,7 +248,7 @@ Public Class C_TBL_IMAGENES_HOME
 
             Return myError
         Catch ex As Exception
-            myError = ex.Message.ToString()
+            myError = ex.Message
             Return myError
         End Try
     End Function
@@ -354,7 +354,7 @@ Public Class C_TBL_IMAGENES_HOME
 
             Return myError
         Catch ex As Exception
-            myError = ex.Message.ToString()
+            myError = ex.Message
             Return myError
         End Try
     End Function
@@ -510,7 +510,7 @@ Public Class C_TBL_IMAGENES_HOME
 
             Return myError
         Catch ex As Exception
-            myError = ex.Message.ToString()
+            myError = ex.Message
             Return myError
         End Try
     End Function
@@ -589,7 +589,7 @@ Public Class C_TBL_IMAGENES_HOME
 
             Return myError
         Catch ex As Exception
-            myError = ex.Message.ToString()
+            myError = ex.Message
             Return myError
         End Try
     End Function

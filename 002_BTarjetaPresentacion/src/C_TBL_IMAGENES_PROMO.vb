@@ -368,7 +368,7 @@ Public Class C_TBL_IMAGENES_PROMO
         Catch ex As Exception
             ' The exception text replaces any messages already collected. It is still non-empty,
             ' so callers treat it as a validation failure.
-            str_mens = ex.Message.ToString
+            str_mens = ex.Message
             Return str_mens
         End Try
     End Function
@@ -505,7 +505,7 @@ Public Class C_TBL_IMAGENES_PROMO
             Return str_mens
 
         Catch ex As Exception
-            str_mens = ex.Message.ToString
+            str_mens = ex.Message
             Return str_mens
         End Try
     End Function
@@ -694,7 +694,7 @@ Public Class C_TBL_IMAGENES_PROMO
             Return str_mens
 
         Catch ex As Exception
-            str_mens = ex.Message.ToString
+            str_mens = ex.Message
             Return str_mens
         End Try
     End Function
@@ -780,7 +780,7 @@ Public Class C_TBL_IMAGENES_PROMO
             Return str_mens
 
         Catch ex As Exception
-            str_mens = ex.Message.ToString
+            str_mens = ex.Message
             Return str_mens
         End Try
     End Function

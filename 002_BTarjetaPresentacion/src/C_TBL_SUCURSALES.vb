@@ -714,7 +714,7 @@ Public Class C_TBL_SUCURSALES
             ' returned as the only message. In VB, Nothing compares equal to "", so a Nothing
             ' field first collects the blank message; then its .Length or IndexOf call throws, and
             ' only the exception text is returned.
-            str_Resultado = ex.Message.ToString
+            str_Resultado = ex.Message
             Return str_Resultado
 
         End Try
@@ -978,7 +978,7 @@ Public Class C_TBL_SUCURSALES
 
 
         Catch ex As Exception
-            str_Resultado = ex.Message.ToString
+            str_Resultado = ex.Message
             Return str_Resultado
 
         End Try
@@ -1294,7 +1294,7 @@ Public Class C_TBL_SUCURSALES
 
 
         Catch ex As Exception
-            str_Resultado = ex.Message.ToString
+            str_Resultado = ex.Message
             Return str_Resultado
 
         End Try
@@ -1393,7 +1393,7 @@ Public Class C_TBL_SUCURSALES
 
 
         Catch ex As Exception
-            str_Resultado = ex.Message.ToString
+            str_Resultado = ex.Message
             Return str_Resultado
 
         End Try
@@ -1646,7 +1646,7 @@ Public Class C_TBL_SUCURSALES
 
 
         Catch ex As Exception
-            str_Resultado = ex.Message.ToString
+            str_Resultado = ex.Message
             Return str_Resultado
 
         End Try

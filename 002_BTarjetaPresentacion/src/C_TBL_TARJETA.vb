@@ -373,7 +373,7 @@ Public Class C_TBL_TARJETA
             Return str_mensajes
 
         Catch ex As Exception
-            str_mensajes = ex.Message.ToString
+            str_mensajes = ex.Message
             Return str_mensajes
         End Try
     End Function
@@ -591,7 +591,7 @@ Public Class C_TBL_TARJETA
             Return str_mensajes
 
         Catch ex As Exception
-            str_mensajes = ex.Message.ToString
+            str_mensajes = ex.Message
             Return str_mensajes
         End Try
     End Function
@@ -834,7 +834,7 @@ Public Class C_TBL_TARJETA
             Return str_mensajes
 
         Catch ex As Exception
-            str_mensajes = ex.Message.ToString
+            str_mensajes = ex.Message
             Return str_mensajes
         End Try
     End Function
@@ -921,7 +921,7 @@ Public Class C_TBL_TARJETA
             Return str_mensajes
 
         Catch ex As Exception
-            str_mensajes = ex.Message.ToString
+            str_mensajes = ex.Message
             Return str_mensajes
         End Try
     End Function
@@ -1020,7 +1020,7 @@ Public Class C_TBL_TARJETA
             Return str_mensajes
 
         Catch ex As Exception
-            str_mensajes = ex.Message.ToString
+            str_mensajes = ex.Message
             Return str_mensajes
         End Try
     End Function
@@ -1100,7 +1100,7 @@ Public Class C_TBL_TARJETA
             Return str_mensajes
 
         Catch ex As Exception
-            str_mensajes = ex.Message.ToString
+            str_mensajes = ex.Message
             Return str_mensajes
         End Try
     End Function

@@ -480,7 +480,7 @@ Public Class C_TBL_TITULAR
             ' Any exception, such as a null argument reaching IndexOf or Length, discards the
             ' messages gathered so far. Only the exception text is returned, which the caller
             ' still treats as a failure.
-            Respuesta = ex.Message.ToString
+            Respuesta = ex.Message
             Return Respuesta
         End Try
     End Function
@@ -831,7 +831,7 @@ Public Class C_TBL_TITULAR
         Catch ex As Exception
             ' An exception replaces the collected messages with its own text, and that text still
             ' blocks the update.
-            Respuesta = ex.Message.ToString
+            Respuesta = ex.Message
             Return Respuesta
         End Try
     End Function
@@ -923,7 +923,7 @@ Public Class C_TBL_TITULAR
             Return Respuesta
         Catch ex As Exception
             ' On exception only its message is returned, and the status change is not sent.
-            Respuesta = ex.Message.ToString
+            Respuesta = ex.Message
             Return Respuesta
         End Try
     End Function
@@ -1059,7 +1059,7 @@ Public Class C_TBL_TITULAR
             End If
             Return Respuesta
         Catch ex As Exception
-            Respuesta = ex.Message.ToString
+            Respuesta = ex.Message
             Return Respuesta
         End Try
     End Function
@@ -1480,7 +1480,7 @@ Public Class C_TBL_TITULAR
         Catch ex As Exception
             ' An exception message replaces the collected messages and still stops the insert,
             ' because the caller checks only for "".
-            Respuesta = ex.Message.ToString
+            Respuesta = ex.Message
             Return Respuesta
         End Try
     End Function

@@ -320,7 +320,7 @@ Public Class C_TBL_VIDEO_INTRO
       Catch ex As Exception
          ' Any exception replaces the messages gathered so far with its own message. The caller
          ' still treats that as a failure because it is not empty.
-         Str_Error = ex.Message.ToString
+         Str_Error = ex.Message
          Return Str_Error
       End Try
    End Function
@@ -405,7 +405,7 @@ Public Class C_TBL_VIDEO_INTRO
          Return Str_Error
 
       Catch ex As Exception
-         Str_Error = ex.Message.ToString
+         Str_Error = ex.Message
          Return Str_Error
       End Try
    End Function
@@ -547,7 +547,7 @@ Public Class C_TBL_VIDEO_INTRO
          Return Str_Error
 
       Catch ex As Exception
-         Str_Error = ex.Message.ToString
+         Str_Error = ex.Message
          Return Str_Error
       End Try
    End Function
@@ -644,7 +644,7 @@ Public Class C_TBL_VIDEO_INTRO
          Return Str_Error
 
       Catch ex As Exception
-         Str_Error = ex.Message.ToString
+         Str_Error = ex.Message
          Return Str_Error
       End Try
    End Function
