@@ -17,7 +17,11 @@ fi
 read -r VERSION CLUSTER PUERTO_PG _ < <(pg_lsclusters --no-header | head -n 1)
 pg_ctlcluster "$VERSION" "$CLUSTER" start >/dev/null 2>&1 || true
 como_postgres() { runuser -u postgres -- "$@"; }
-until como_postgres psql -p "$PUERTO_PG" -qtAc 'SELECT 1' >/dev/null 2>&1; do sleep 1; done
+ESPERA=60
+until como_postgres psql -p "$PUERTO_PG" -qtAc 'SELECT 1' >/dev/null 2>&1; do
+   (( --ESPERA )) || { echo "PostgreSQL $VERSION/$CLUSTER did not start:" >&2; tail -n 20 "/var/log/postgresql/postgresql-$VERSION-$CLUSTER.log" >&2; exit 1; }
+   sleep 1
+done
 como_postgres psql -p "$PUERTO_PG" -q -v ON_ERROR_STOP=1 >/dev/null <<SQL
 SET client_min_messages = warning;
 SELECT pg_terminate_backend(pid) FROM pg_stat_activity WHERE datname = '$BASE';
